@@ -1,0 +1,148 @@
+Namespace Search
+    Friend Class CompanySearchProvider
+        Implements ISearchProvider
+
+#Region " Public Methods "
+
+        ''' <summary>
+        ''' Runs one query per search type and returns a new list, never Nothing. A search type with
+        ''' no case below, or a search with no hits and no fallback, gives an empty list.
+        ''' </summary>
+        Public Function Search(ByVal searchCriteria As SearchCriteria) As System.Collections.Generic.List(Of SearchResult) Implements ISearchProvider.Search
+            Dim results As New List(Of SearchResult)
+            Select Case searchCriteria.SearchType
+                Case SearchType.Assistant
+                    Dim assistantContext As New DataEntities.DAAssistantEntities
+                    Dim results1 = (From users In assistantContext.DAAUser _
+                                   Where users.Company.Contains(searchCriteria.SearchValue) _
+                                   Order By users.User_id Descending _
+                                   Select New With {.Company = users.Company, .User_id = users.User_id})
+                    ' Count sends its own query to the database, and the loop then runs the query
+                    ' again. So the count and the rows come from two separate reads.
+                    If results1.Count > 0 Then
+                        For Each User In results1
+                            Dim oSearchResult As New CompanySearchResult
+                            oSearchResult.CompanyName = User.Company
+                            ' The numeric id is turned into a string because ProductId holds text
+                            ' for every search type.
+                            oSearchResult.ProductId = CType(User.User_id, String)
+                            results.Add(oSearchResult)
+                        Next
+                    Else
+                        ' The fallback applies only with the StartsWith option. It ignores the
+                        ' search value and returns the newest ResultCount users by User_id. With
+                        ' any other option, an empty search stays empty.
+                        If searchCriteria.SearchOptions = SearchOptions.StartsWith Then
+                            Dim results2 = (From users In assistantContext.DAAUser _
+                                               Order By users.User_id Descending _
+                                               Select New With {.Company = users.Company, .User_id = users.User_id}).Take(searchCriteria.ResultCount)
+                            For Each User In results2
+                                Dim oSearchResult As New CompanySearchResult
+                                oSearchResult.CompanyName = User.Company
+                                oSearchResult.ProductId = CType(User.User_id, String)
+                                results.Add(oSearchResult)
+                            Next
+                        Else
+                        End If
+                    End If
+                Case SearchType.Division
+                    Dim assistantContext As New DataEntities.DAAssistantEntities
+                    ' Here the search value must be a whole number, the user id whose divisions
+                    ' are listed. Convert.ToInt32 throws FormatException on text such as "abc" and
+                    ' OverflowException past Int32 range.
+                    Dim companyId As Integer = Convert.ToInt32(searchCriteria.SearchValue)
+                    Dim results1 = (From users In assistantContext.DAAUserMC
+                               Where users.User_ID = companyId
+                               Select New With {.Company_ID = users.Company_ID, .DivName = users.DivName}).Distinct
+                    If results1.Count > 0 Then
+                        For Each User In results1
+                            ' Division names that parse as numbers are left out of the results.
+                            If IsNumeric(User.DivName) Then
+                                Continue For
+                            End If
+                            Dim oSearchResult As New CompanySearchResult
+                            oSearchResult.CompanyName = User.DivName
+                            oSearchResult.ProductId = CType(User.Company_ID, String)
+                            results.Add(oSearchResult)
+                        Next
+                    End If
+                ' This case searches DACompany, while CompanyName below searches CompanyInfo in
+                ' another context. Each case reports its own id column as ProductId.
+                Case SearchType.Company
+                    Dim oDAdminEntities As New RenbeVio.Accounting.DataEntities.DAAdminEntities
+                    Dim companies = (From userCompanies In oDAdminEntities.DACompany _
+                                 Where userCompanies.CoName.Contains(searchCriteria.SearchValue) _
+                                Order By userCompanies.BSCompany_ID Descending _
+                                 Select New With {.CoName = userCompanies.CoName, .BSCompany_ID = userCompanies.BSCompany_ID})
+                    If companies.Count > 0 Then
+                        For Each userCompany In companies
+                            Dim result As New CompanySearchResult
+                            result.CompanyName = userCompany.CoName
+                            result.ProductId = CType(userCompany.BSCompany_ID, String)
+                            results.Add(result)
+                        Next
+                    Else
+                        ' This follows the same StartsWith-only fallback as the Assistant case,
+                        ' ordered by BSCompany_ID.
+                        If searchCriteria.SearchOptions = SearchOptions.StartsWith Then
+                            companies = (From userCompanies In oDAdminEntities.DACompany _
+                                       Order By userCompanies.BSCompany_ID Descending _
+                                        Select New With {.CoName = userCompanies.CoName, .BSCompany_ID = userCompanies.BSCompany_ID}).Take(searchCriteria.ResultCount)
+                            For Each userCompany In companies
+                                Dim result As New CompanySearchResult
+                                result.CompanyName = userCompany.CoName
+                                result.ProductId = CType(userCompany.BSCompany_ID, String)
+                                results.Add(result)
+                            Next
+                        Else
+                        End If
+                    End If
+                Case SearchType.CompanyName
+                    Dim companyContext As New DataEntities.DACompanyEntities
+                    Dim companies = (From userCompanies In companyContext.CompanyInfo _
+                                     Where userCompanies.CompanyName.Contains(searchCriteria.SearchValue) _
+                                    Order By userCompanies.Company_ID Descending _
+                                     Select New With {.CompanyName = userCompanies.CompanyName, .Company_ID = userCompanies.Company_ID})
+                    If companies.Count > 0 Then
+                        For Each userCompany In companies
+                            Dim result As New CompanySearchResult
+                            result.CompanyName = userCompany.CompanyName
+                            result.ProductId = CType(userCompany.Company_ID, String)
+                            results.Add(result)
+                        Next
+                    Else
+                        ' This follows the same StartsWith-only fallback, ordered by Company_ID.
+                        If searchCriteria.SearchOptions = SearchOptions.StartsWith Then
+                            companies = (From userCompanies In companyContext.CompanyInfo _
+                                           Order By userCompanies.Company_ID Descending _
+                                            Select New With {.CompanyName = userCompanies.CompanyName, .Company_ID = userCompanies.Company_ID}).Take(searchCriteria.ResultCount)
+                            For Each userCompany In companies
+                                Dim result As New CompanySearchResult
+                                result.CompanyName = userCompany.CompanyName
+                                result.ProductId = CType(userCompany.Company_ID, String)
+                                results.Add(result)
+                            Next
+                        Else
+                        End If
+                    End If
+                Case SearchType.AccountID
+                    Dim accountEnitites As New DataEntities.AccountDBEntities
+
+                    ' This case matches on searchCriteria.AccountId, not SearchValue, and keeps
+                    ' only services whose name contains "DAPro". It has no fallback, and one
+                    ' account with several such services yields one result per service.
+                    Dim accountServices = From accountServices1 In accountEnitites.AccountServices Where accountServices1.Service.Name.Contains("DAPro") AndAlso accountServices1.Accounts.AccountId = searchCriteria.AccountId Select New With {.CompanyName = accountServices1.Accounts.CompanyName, .BSCId = accountServices1.BSCId}
+                    For Each accountService In accountServices
+                        Dim oSearchResult As New CompanySearchResult
+                        oSearchResult.CompanyName = accountService.CompanyName
+                        oSearchResult.ProductId = CType(accountService.BSCId, String)
+                        results.Add(oSearchResult)
+                    Next
+            End Select
+            Return results
+        End Function
+
+#End Region
+    End Class
+
+End Namespace
