@@ -59,4 +59,16 @@ Namespace My
 End Namespace
 
 Namespace My
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute(),  _
+     Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()>  _
+    Friend Module MySettingsProperty
+        
+        <Global.System.ComponentModel.Design.HelpKeywordAttribute("My.Settings")>  _
+        Friend ReadOnly Property Settings() As Global.RenbeVio.Accounting.My.MySettings
+            Get
+                Return Global.RenbeVio.Accounting.My.MySettings.Default
+            End Get
+        End Property
+    End Module
 End Namespace
