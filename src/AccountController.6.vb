@@ -80,7 +80,7 @@ Partial Public Class AccountController
     <Obsolete()> _
     Public Shared Sub UpdateTransaction(ByVal trxId As Integer, ByVal quickBooksInvoiceId As String)
         Using Con As New AccountDBEntities()
-            Dim objectSet As ObjectQuery(Of Transactions) = Con.Transactions
+            Dim objectSet As IQueryable(Of Transactions) = Con.Transactions
             Dim nullTrxs = From trx In objectSet Where trx.TransactionId = trxId
             Dim nullTrxsCount As Integer = nullTrxs.Count
 
@@ -116,7 +116,7 @@ Partial Public Class AccountController
     Public Shared Function IsSyncDataAvailable() As Boolean
         Using Con As New AccountDBEntities()
             Dim lastSyncDate As Date = GetLastSyncDate()
-            Dim objectSet As ObjectQuery(Of Invoices) = Con.Invoices
+            Dim objectSet As IQueryable(Of Invoices) = Con.Invoices
             ' An invoice is pending when it was created or updated after the last sync, or has no
             ' QuickBooks invoice number.
             Dim invoiceIds = (From invoice In objectSet Where (invoice.CreatedDate > lastSyncDate) OrElse (invoice.UpdatedDate.HasValue AndAlso invoice.UpdatedDate > lastSyncDate) OrElse invoice.QBInvoiceNumber = "" Select invoice.InvoiceId)

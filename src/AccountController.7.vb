@@ -62,6 +62,7 @@ Partial Public Class AccountController
                 If DateTime.Now.Day = nextBillDate.Day Then
                     'If the account service is cancled then no need to process it.  Since there is no discount and the price is zero
                     Dim accountServices As List(Of AccountService) = GetPaymentDueAccountServices(GetNextScheduledBillDate())
+                    ValidateInitialBillDates(accountServices)
                     ' Cancelled services are skipped inside CreateInvoices.
                     Dim invoices As List(Of Invoice) = CreateInvoices(accountServices)
                     ProcessInvoices(invoices)
@@ -218,11 +219,13 @@ Partial Public Class AccountController
             If invoice Is Nothing Then
                 invoice = New Invoice
                 invoice.Account = GetAccountById(accountId)
+                invoice.PaymentMethod = accountService.PaymentMethod
                 invoice.InvoiceDate = DateTime.Now
                 invoices.Add(invoice)
             End If
 
             invoice.LineItems.Add(lineItem)
+            invoice.InvoiceTotal += lineItem.Price
 
             ' Keep the invoice's status unless the service is suspended or the card expired before
             ' the current month. A card stays valid through its whole expiry month: an expiry in

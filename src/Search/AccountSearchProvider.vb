@@ -9,24 +9,24 @@ Friend Class AccountSearchProvider : Implements ISearchProvider
 
         ' With any search type other than AllFields, an empty or null SearchValue skips the lookup
         ' and returns an empty list. AllFields ignores the value and returns every account.
-        If searchCriteria.SearchType = SearchCriteria.CriteriaType.AllFields OrElse Not String.IsNullOrEmpty(searchCriteria.SearchValue) Then
+        If searchCriteria.SearchType = SearchType.AccountSearchType.All OrElse Not String.IsNullOrEmpty(searchCriteria.SearchValue) Then
             Select Case searchCriteria.SearchType
-                Case SearchCriteria.CriteriaType.AcctID
+                Case SearchType.AccountSearchType.AccountId
                     ' A non-numeric value leaves the results empty instead of running the query.
                     If IsNumeric(searchCriteria.SearchValue) Then
                         results = (From account In context.Accounts.Include("Addresses")
                                    Where account.AccountId = searchCriteria.SearchValue).ToList()
                     End If
-                Case SearchCriteria.CriteriaType.Company
+                Case SearchType.AccountSearchType.CompanyName
                     ' Lowering both sides makes the match case-insensitive. It matches any
                     ' substring, so "acme" finds "ACME Towing".
                     results = (From account In context.Accounts.Include("Addresses")
                                Where account.CompanyName.ToLower.Contains(searchCriteria.SearchValue.ToLower)).ToList()
-                Case SearchCriteria.CriteriaType.QBAcctID
+                Case SearchType.AccountSearchType.QuickBooksAccountId
                     results = (From account In context.Accounts.Include("Addresses")
                                Where account.QBAccountId = searchCriteria.SearchValue).ToList()
 
-                Case SearchCriteria.CriteriaType.PayerId
+                Case SearchType.AccountSearchType.GatewayPayerId
 
                     If IsNumeric(searchCriteria.SearchValue) Then
                         Dim gpi As Integer = Convert.ToInt32(searchCriteria.SearchValue)
@@ -34,7 +34,7 @@ Friend Class AccountSearchProvider : Implements ISearchProvider
                                   Where paymentMethod.GatewayPayerId = gpi Select paymentMethod.Accounts).Distinct.ToList()
                     End If
 
-                Case SearchCriteria.CriteriaType.RoboticsID
+                Case SearchType.AccountSearchType.DispatchAnywhereId
                     If IsNumeric(searchCriteria.SearchValue) Then
                         Dim cid As Integer = System.Int32.Parse(searchCriteria.SearchValue)
                         ' BSCId holds the id for more than one service. The display-text filter
@@ -43,17 +43,17 @@ Friend Class AccountSearchProvider : Implements ISearchProvider
                         results = (From accsrvs In context.AccountServices
                                   Where accsrvs.BSCId = cid AndAlso accsrvs.Service.DisplayText.Contains("Dispatch Anywhere") Select accsrvs.Accounts).Distinct.ToList()
                     End If
-                Case SearchCriteria.CriteriaType.TowMagicId
+                Case SearchType.AccountSearchType.TowmagicId
                     If IsNumeric(searchCriteria.SearchValue) Then
                         Dim cid As Integer = System.Int32.Parse(searchCriteria.SearchValue)
                         results = (From accsrvs In context.AccountServices
                                   Where accsrvs.BSCId = cid AndAlso accsrvs.Service.DisplayText.Contains("TowMagic") Select accsrvs.Accounts).Distinct.ToList()
                     End If
-                Case SearchCriteria.CriteriaType.AccountMgr
+                Case SearchType.AccountSearchType.AccountManager
                     results = (From managers In context.AccountManagers
                               Where managers.AdminUsers.Login = searchCriteria.SearchValue Select managers.Accounts).Distinct.ToList()
 
-                Case SearchCriteria.CriteriaType.Email
+                Case SearchType.AccountSearchType.EmailAddress
 
                     Dim bscacc As New List(Of Accounts)
                     bscacc.AddRange((From accounts In context.Accounts
@@ -68,7 +68,7 @@ Friend Class AccountSearchProvider : Implements ISearchProvider
                     ' one instance per account key.
                     results = (bscacc).Distinct.ToList
 
-                Case SearchCriteria.CriteriaType.AllFields
+                Case SearchType.AccountSearchType.All
                     results = (From accounts In context.Accounts.Include("Addresses")
                                Select accounts).ToList
             End Select

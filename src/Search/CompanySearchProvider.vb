@@ -11,7 +11,7 @@ Namespace Search
         Public Function Search(ByVal searchCriteria As SearchCriteria) As System.Collections.Generic.List(Of SearchResult) Implements ISearchProvider.Search
             Dim results As New List(Of SearchResult)
             Select Case searchCriteria.SearchType
-                Case SearchType.Assistant
+                Case SearchType.CompanySearchType.TowMagicSearch
                     Dim assistantContext As New DataEntities.DAAssistantEntities
                     Dim results1 = (From users In assistantContext.DAAUser _
                                    Where users.Company.Contains(searchCriteria.SearchValue) _
@@ -32,7 +32,7 @@ Namespace Search
                         ' The fallback applies only with the StartsWith option. It ignores the
                         ' search value and returns the newest ResultCount users by User_id. With
                         ' any other option, an empty search stays empty.
-                        If searchCriteria.SearchOptions = SearchOptions.StartsWith Then
+                        If searchCriteria.SearchOptions = SearchOptions.CompanySearchOptions.IncludeDefualtResults Then
                             Dim results2 = (From users In assistantContext.DAAUser _
                                                Order By users.User_id Descending _
                                                Select New With {.Company = users.Company, .User_id = users.User_id}).Take(searchCriteria.ResultCount)
@@ -45,7 +45,7 @@ Namespace Search
                         Else
                         End If
                     End If
-                Case SearchType.Division
+                Case SearchType.CompanySearchType.TowMagicSubSearch
                     Dim assistantContext As New DataEntities.DAAssistantEntities
                     ' Here the search value must be a whole number, the user id whose divisions
                     ' are listed. Convert.ToInt32 throws FormatException on text such as "abc" and
@@ -68,7 +68,7 @@ Namespace Search
                     End If
                 ' This case searches DACompany, while CompanyName below searches CompanyInfo in
                 ' another context. Each case reports its own id column as ProductId.
-                Case SearchType.Company
+                Case SearchType.CompanySearchType.DispatchAnywhereProSearch
                     Dim oDAdminEntities As New RenbeVio.Accounting.DataEntities.DAAdminEntities
                     Dim companies = (From userCompanies In oDAdminEntities.DACompany _
                                  Where userCompanies.CoName.Contains(searchCriteria.SearchValue) _
@@ -84,7 +84,7 @@ Namespace Search
                     Else
                         ' This follows the same StartsWith-only fallback as the Assistant case,
                         ' ordered by BSCompany_ID.
-                        If searchCriteria.SearchOptions = SearchOptions.StartsWith Then
+                        If searchCriteria.SearchOptions = SearchOptions.CompanySearchOptions.IncludeDefualtResults Then
                             companies = (From userCompanies In oDAdminEntities.DACompany _
                                        Order By userCompanies.BSCompany_ID Descending _
                                         Select New With {.CoName = userCompanies.CoName, .BSCompany_ID = userCompanies.BSCompany_ID}).Take(searchCriteria.ResultCount)
@@ -97,7 +97,7 @@ Namespace Search
                         Else
                         End If
                     End If
-                Case SearchType.CompanyName
+                Case SearchType.CompanySearchType.DispatchAnywhereStarterSearch
                     Dim companyContext As New DataEntities.DACompanyEntities
                     Dim companies = (From userCompanies In companyContext.CompanyInfo _
                                      Where userCompanies.CompanyName.Contains(searchCriteria.SearchValue) _
@@ -112,7 +112,7 @@ Namespace Search
                         Next
                     Else
                         ' This follows the same StartsWith-only fallback, ordered by Company_ID.
-                        If searchCriteria.SearchOptions = SearchOptions.StartsWith Then
+                        If searchCriteria.SearchOptions = SearchOptions.CompanySearchOptions.IncludeDefualtResults Then
                             companies = (From userCompanies In companyContext.CompanyInfo _
                                            Order By userCompanies.Company_ID Descending _
                                             Select New With {.CompanyName = userCompanies.CompanyName, .Company_ID = userCompanies.Company_ID}).Take(searchCriteria.ResultCount)
@@ -125,7 +125,7 @@ Namespace Search
                         Else
                         End If
                     End If
-                Case SearchType.AccountID
+                Case SearchType.CompanySearchType.MotorclubBillingSearch
                     Dim accountEnitites As New DataEntities.AccountDBEntities
 
                     ' This case matches on searchCriteria.AccountId, not SearchValue, and keeps

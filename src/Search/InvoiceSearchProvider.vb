@@ -29,38 +29,38 @@ Class InvoiceSearchProvider
         invoices = New Generic.List(Of DataEntities.Invoices)
 
         Select Case searchCriteria.SearchType
-            Case Objects.SearchType.ShowAll
+            Case SearchType.InvoiceSearchType.All
 
-                Dim invoicesQuery As System.Data.Objects.ObjectQuery(Of DataEntities.Invoices) = dc.Invoices.Include("Accounts")
+                Dim invoicesQuery As IQueryable(Of DataEntities.Invoices) = dc.Invoices.Include("Accounts")
 
                 ' This branch has no Take. Only the trim at the end limits its size.
                 Dim t = (From invoice In invoicesQuery Where invoice.InvoiceDate >= startDate AndAlso invoice.InvoiceDate < endDate Order By invoice.InvoiceId Descending Select invoice)
 
                 invoices = t.ToList
 
-            Case Objects.SearchType.SearchByInvoiceId
-                Dim invoicesQuery As System.Data.Objects.ObjectQuery(Of DataEntities.Invoices) = dc.Invoices.Include("Accounts")
+            Case SearchType.InvoiceSearchType.AccountId
+                Dim invoicesQuery As IQueryable(Of DataEntities.Invoices) = dc.Invoices.Include("Accounts")
 
                 Dim t = (From invoice In invoicesQuery Where invoice.InvoiceDate >= startDate AndAlso invoice.InvoiceDate < endDate AndAlso invoice.Accounts.AccountId = searchCriteria.SearchValue Order By invoice.InvoiceId Descending Select invoice).Take((searchCriteria.ResultCount))
 
                 invoices = t.ToList
 
-            Case Objects.SearchType.SearchByCompany
-                Dim invoicesQuery As System.Data.Objects.ObjectQuery(Of DataEntities.Invoices) = dc.Invoices.Include("Accounts")
+            Case SearchType.InvoiceSearchType.CompanyName
+                Dim invoicesQuery As IQueryable(Of DataEntities.Invoices) = dc.Invoices.Include("Accounts")
 
                 Dim t = (From invoice In invoicesQuery Where invoice.InvoiceDate >= startDate AndAlso invoice.InvoiceDate < endDate AndAlso invoice.Accounts.CompanyName.Contains(searchCriteria.SearchValue) Order By invoice.InvoiceId Descending Select invoice).Take((searchCriteria.ResultCount))
 
                 invoices = t.ToList
 
-            Case Objects.SearchType.SearchByQBInvoiceNumber
+            Case SearchType.InvoiceSearchType.QBInvoiceNumber
 
-                Dim invoicesQuery As System.Data.Objects.ObjectQuery(Of DataEntities.Invoices) = dc.Invoices.Include("Accounts")
+                Dim invoicesQuery As IQueryable(Of DataEntities.Invoices) = dc.Invoices.Include("Accounts")
 
                 Dim t = (From invoice In invoicesQuery Where invoice.InvoiceDate >= startDate AndAlso invoice.InvoiceDate < endDate AndAlso invoice.QBInvoiceNumber = searchCriteria.SearchValue Order By invoice.InvoiceId Descending Select invoice).Take((searchCriteria.ResultCount))
 
                 invoices = t.ToList
 
-            Case Objects.SearchType.SearchByConponentName
+            Case SearchType.InvoiceSearchType.BillTo
                 'Hope to come with a better way to search products in the future ;).
                 Dim names() = searchCriteria.SearchValue.Split(" "c)
 
@@ -75,7 +75,7 @@ Class InvoiceSearchProvider
                                     lineItems.AccountServices.AccountPaymentMethods.Contacts.FirstName = firstName AndAlso _
                                     lineItems.AccountServices.AccountPaymentMethods.Contacts.LastName = lastName AndAlso _
                                     lineItems.Invoices.InvoiceDate >= startDate AndAlso lineItems.Invoices.InvoiceDate < endDate _
-                            Select lineItems.Invoices).Take(searchCriteria.ResultCount)
+                            Select inv = lineItems.Invoices).Take(searchCriteria.ResultCount)
 
 
                     invoices = t.ToList
@@ -86,7 +86,7 @@ Class InvoiceSearchProvider
                           Where lineItems.AccountPaymentMethods IsNot Nothing AndAlso _
                               lineItems.AccountPaymentMethods.Contacts.FirstName = firstName AndAlso _
                               lineItems.AccountPaymentMethods.Contacts.LastName = lastName _
-                   Select lineitems.Invoices).Take(searchCriteria.ResultCount)
+                   Select inv = lineitems.Invoices).Take(searchCriteria.ResultCount)
 
 
                     invoices.AddRange(t.ToList)
@@ -110,8 +110,8 @@ Class InvoiceSearchProvider
                     invoices = invoices.Distinct().ToList
                 End If
 
-            Case Objects.SearchType.SearchByTotalInvoiceAmount
-                Dim invoicesQuery As System.Data.Objects.ObjectQuery(Of DataEntities.Invoices) = dc.Invoices.Include("Accounts")
+            Case SearchType.InvoiceSearchType.InvoiceNumber
+                Dim invoicesQuery As IQueryable(Of DataEntities.Invoices) = dc.Invoices.Include("Accounts")
 
                 ' This branch matches on InvoiceId and does not apply the date range.
                 Dim t = (From invoice In invoicesQuery Where invoice.InvoiceId = searchCriteria.SearchValue Order By invoice.InvoiceId Descending Select invoice).Take((searchCriteria.ResultCount))
@@ -121,21 +121,21 @@ Class InvoiceSearchProvider
 
         ' These filters run in memory after Take, so fewer than ResultCount results can come back.
         If invoices.Count > 0 Then
-            If searchCriteria.SearchOptions = Objects.SearchOptions.OpenInvoices Then
+            If searchCriteria.SearchOptions = SearchOptions.InvoiceSearchOptions.Open Then
 
                 invoices = (From i In invoices
                            Where i.InvoiceStatus <> Objects.InvoiceStatus.Paid
                            Order By i.InvoiceId Descending
                            Select i).ToList
 
-            ElseIf searchCriteria.SearchOptions = Objects.SearchOptions.ClosedInvoices Then
+            ElseIf searchCriteria.SearchOptions = SearchOptions.InvoiceSearchOptions.Closed Then
 
                 invoices = (From i In invoices
                           Where i.InvoiceStatus = Objects.InvoiceStatus.Paid
                           Order By i.InvoiceId Descending
                           Select i).ToList
 
-            ElseIf searchCriteria.SearchOptions = Objects.SearchOptions.PendingInvoices Then
+            ElseIf searchCriteria.SearchOptions = SearchOptions.InvoiceSearchOptions.Pending Then
 
                 ' Pending means future-dated, whatever the stored status.
                 invoices = (From i In invoices

@@ -18,6 +18,24 @@ End Class
 ''' Serializable is not inherited, so every subclass repeats the attribute.
 ''' </summary>
 <Serializable()> _
+Public Class AccountSearchResult
+    Inherits SearchResult
+
+    Public Property AccountId As Integer
+
+    Public Property CompanyName As String
+
+    Public Property City As String
+
+    Public Property State As String
+
+    Public Property PostalCode As String
+
+    Public Property PrimaryPhone As String
+
+End Class
+
+<Serializable()> _
 Public Class CompanySearchResult
     Inherits SearchResult
 

@@ -14,5 +14,7 @@ Public Enum PaymentMethodSearchType
     ExpiredInUse
     Expiring
     ExpiringInUse
+    ExpirationMonth
+    ExpirationMonthYear
 End Enum
 End Namespace
