@@ -13,6 +13,7 @@ Namespace Objects
         Public Property GatewayCustomerId As Integer
         Public Property GateWayGroupId As String
         Public Property AccountServices As New List(Of AccountService)
+        Public Property AccountManagers As New List(Of AccountManager)
     End Class
 
     <Serializable()> _
