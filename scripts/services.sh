@@ -12,8 +12,9 @@ as_pg() { if [ "$(id -u)" = 0 ]; then runuser -u postgres -- "$@"; else "$@"; fi
 case "${1:-}" in
 start)
     "$0" stop >/dev/null 2>&1 || true
-    rm -rf "$run" && mkdir -p "$run/pg" "$run/sock" "$run/mail-tests" "$run/mail-example"
-    [ "$(id -u)" = 0 ] && chown postgres "$run/pg" "$run/sock"
+    mkdir -p "$run" && find "$run" -mindepth 1 -delete && mkdir -p "$run/pg" "$run/sock" "$run/mail-tests" "$run/mail-example"
+    touch "$run/pg.log"
+    [ "$(id -u)" = 0 ] && chown postgres "$run/pg" "$run/sock" "$run/pg.log"
     as_pg "$pgbin/initdb" -A trust -U postgres -D "$run/pg" >"$run/initdb.log"
     as_pg "$pgbin/pg_ctl" -D "$run/pg" -l "$run/pg.log" -w \
         -o "-c listen_addresses=127.0.0.1 -p 54329 -c unix_socket_directories=$run/sock" start >/dev/null
