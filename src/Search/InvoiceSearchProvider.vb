@@ -85,7 +85,8 @@ Class InvoiceSearchProvider
                     t = (From lineitems In dc.LineItems _
                           Where lineItems.AccountPaymentMethods IsNot Nothing AndAlso _
                               lineItems.AccountPaymentMethods.Contacts.FirstName = firstName AndAlso _
-                              lineItems.AccountPaymentMethods.Contacts.LastName = lastName _
+                              lineItems.AccountPaymentMethods.Contacts.LastName = lastName AndAlso _
+                              lineItems.Invoices.InvoiceDate >= startDate AndAlso lineItems.Invoices.InvoiceDate < endDate _
                    Select inv = lineitems.Invoices).Take(searchCriteria.ResultCount)
 
 
