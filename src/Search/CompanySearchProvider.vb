@@ -29,7 +29,7 @@ Namespace Search
                             results.Add(oSearchResult)
                         Next
                     Else
-                        ' The fallback applies only with the StartsWith option. It ignores the
+                        ' The fallback applies only with the IncludeDefualtResults option. It ignores the
                         ' search value and returns the newest ResultCount users by User_id. With
                         ' any other option, an empty search stays empty.
                         If searchCriteria.SearchOptions = SearchOptions.CompanySearchOptions.IncludeDefualtResults Then
@@ -82,7 +82,7 @@ Namespace Search
                             results.Add(result)
                         Next
                     Else
-                        ' This follows the same StartsWith-only fallback as the Assistant case,
+                        ' This follows the same IncludeDefualtResults-only fallback as the Assistant case,
                         ' ordered by BSCompany_ID.
                         If searchCriteria.SearchOptions = SearchOptions.CompanySearchOptions.IncludeDefualtResults Then
                             companies = (From userCompanies In oDAdminEntities.DACompany _
@@ -111,7 +111,7 @@ Namespace Search
                             results.Add(result)
                         Next
                     Else
-                        ' This follows the same StartsWith-only fallback, ordered by Company_ID.
+                        ' This follows the same IncludeDefualtResults-only fallback, ordered by Company_ID.
                         If searchCriteria.SearchOptions = SearchOptions.CompanySearchOptions.IncludeDefualtResults Then
                             companies = (From userCompanies In companyContext.CompanyInfo _
                                            Order By userCompanies.Company_ID Descending _
