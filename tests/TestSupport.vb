@@ -4,6 +4,7 @@ Imports Npgsql
 
 ' The tests share one set of databases, the stand-ins and the mail folder, so they run one at a time.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+<Assembly: TestHostSettings>
 
 ''' <summary>
 ''' What the tests need around the library: SQL on the test databases, the mail pickup folder and
@@ -64,3 +65,27 @@ Public Module TestSupport
     End Function
 
 End Module
+
+''' <summary>
+''' Under Mono the test host's AppDomain has no entry assembly, so My.Settings reads its defaults
+''' (the real gateway URLs) instead of App.config's applicationSettings. Before the first test
+''' this copies them from App.config. (A SOAP call starts System.Web, whose configuration then
+''' reads System.Web.dll.config, a copy of App.config: see the .vbproj.)
+''' </summary>
+<AttributeUsage(AttributeTargets.Assembly)>
+Public Class TestHostSettingsAttribute
+    Inherits Xunit.Sdk.BeforeAfterTestAttribute
+
+    Private Shared _copied As Boolean
+
+    Public Overrides Sub Before(ByVal methodUnderTest As Reflection.MethodInfo)
+        If _copied Then Return
+        Dim settings As RenbeVio.Accounting.My.MySettings = RenbeVio.Accounting.My.MySettings.Default
+        Dim section = CType(System.Configuration.ConfigurationManager.GetSection("applicationSettings/RenbeVio.Accounting.My.MySettings"), System.Configuration.ClientSettingsSection)
+        For Each setting As System.Configuration.SettingElement In section.Settings
+            settings(setting.Name) = Convert.ChangeType(setting.Value.ValueXml.InnerText, settings.Properties(setting.Name).PropertyType, Globalization.CultureInfo.InvariantCulture)
+        Next
+        _copied = True
+    End Sub
+
+End Class
