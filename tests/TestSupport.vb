@@ -89,3 +89,39 @@ Public Class TestHostSettingsAttribute
     End Sub
 
 End Class
+
+''' <summary>
+''' Accounts for the data-layer tests, built the way the web site fills them in.
+''' </summary>
+Public Module AccountFixtures
+
+    ''' <summary>
+    ''' A new account (not added yet) with one active service of the given catalogue service, paid
+    ''' by a VISA card. The gateway needs the merchant credentials, so they are stored first.
+    ''' </summary>
+    Public Function NewAccount(ByVal service As Service, Optional ByVal cardNumber As String = "4111111111111111") As Account
+        AccountController.InsertMerchantCredentials("merchant-1", "key-1")
+        Dim account As New Account With {.CompanyName = Unique("Company"), .UserName = Unique("user"), .Password = "secret"}
+        account.CompanyContact = New Contact With {.FirstName = "Pat", .LastName = "Doe", .EmailAddress = "pat@example.com", .PrimaryPhone = "5551234567"}
+        account.CompanyAddress = New Address With {.Line1 = "1 Main St", .City = "Springfield", .State = "IL", .ZipCode = "62701", .Country = "US"}
+        account.AccountServices.Add(New AccountService With {.Service = service, .InitialBillDate = Date.Today, .PaymentMethod = NewCard(cardNumber)})
+        Return account
+    End Function
+
+    Public Function NewCard(ByVal cardNumber As String) As PaymentMethod
+        Return New PaymentMethod With {.PaymentMethodType = PaymentMethodType.VISA,
+            .CreditCard = New CreditCard With {.CardNumber = cardNumber, .ExpirationMonth = 12, .ExpirationYear = Date.Today.Year + 1},
+            .BillingContact = New Contact With {.FirstName = "Pat", .LastName = "Doe", .EmailAddress = "pat@example.com"},
+            .BillingAddress = New Address With {.Line1 = "1 Main St", .City = "Springfield", .State = "IL", .ZipCode = "62701", .Country = "US"}}
+    End Function
+
+    ''' <summary>
+    ''' A catalogue service of its own, added through AddService.
+    ''' </summary>
+    Public Function NewService() As Service
+        Dim service As New Service With {.ServiceName = Unique("Service"), .DisplayText = Unique("Display")}
+        AccountController.AddService(service)
+        Return service
+    End Function
+
+End Module

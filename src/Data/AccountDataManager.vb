@@ -256,11 +256,16 @@ Namespace Data
                 .Include("AccountPaymentMethods.Contacts").Include("AccountPaymentMethods.Addresses") _
                 .Where(Function(a) accountServiceIds.Contains(a.AccountServiceId)).OrderBy(Function(a) a.AccountServiceId).ToList()
             Dim services As New Dictionary(Of Integer, Service)
+            ' Services paid by the same payment method share one object, so a change made through
+            ' one of them is not undone by the others when the account is saved.
+            Dim paymentMethods As New Dictionary(Of Integer, PaymentMethod)
             Dim accountServices As New List(Of AccountService)
             For Each row In rows
                 If Not services.ContainsKey(row.Service.ServiceId) Then services(row.Service.ServiceId) = toService(context, row.Service)
+                Dim paymentMethodId As Integer = If(row.AccountPaymentMethods Is Nothing, 0, row.AccountPaymentMethods.AccountPaymentMethodId)
+                If Not paymentMethods.ContainsKey(paymentMethodId) Then paymentMethods(paymentMethodId) = toPaymentMethod(row.AccountPaymentMethods)
                 Dim accountService As New AccountService With {.Id = row.AccountServiceId, .AccountId = row.Accounts.AccountId, .CompanyName = row.Accounts.CompanyName,
-                                                               .Service = services(row.Service.ServiceId), .PaymentMethod = toPaymentMethod(row.AccountPaymentMethods),
+                                                               .Service = services(row.Service.ServiceId), .PaymentMethod = paymentMethods(paymentMethodId),
                                                                .ServiceStatus = CType(row.AccountServiceStatus.AccountStatusId, ServiceStatus), .BSCId = row.BSCId,
                                                                .DiscountAmount = row.Discount, .DiscountExpireDate = row.DiscountExpireDate, .InitialBillDate = row.InitialBillDate}
                 accountService.MarkOld()
