@@ -1,8 +1,5 @@
-Imports System.Configuration
 Imports System.IO
 Imports System.Net
-Imports System.Reflection
-Imports System.Runtime.CompilerServices
 Imports Npgsql
 
 ' The tests share one set of databases, the stand-ins and the mail folder, so they run one at a time.
@@ -16,21 +13,6 @@ Imports Npgsql
 Public Module TestSupport
 
     Public ReadOnly MailFolder As String = "/tmp/renbevio/mail-tests"
-
-    ''' <summary>
-    ''' Under Mono the first SOAP call starts System.Web's HttpRuntime, which swaps the config system
-    ''' for a web one that no longer reads this dll's config, and My.Settings reads the test host's
-    ''' config. So HttpRuntime is started here, the client config system is put back, and the
-    ''' library's settings are taken from this config's applicationSettings.
-    ''' </summary>
-    Sub New()
-        RuntimeHelpers.RunClassConstructor(Type.GetType("System.Web.HttpRuntime, System.Web, Version=4.0.0.0, Culture=neutral, PublicKeyToken=b03f5f7f11d50a3a").TypeHandle)
-        Dim clientSystem = Activator.CreateInstance(GetType(ConfigurationManager).Assembly.GetType("System.Configuration.ClientConfigurationSystem"), True)
-        GetType(ConfigurationManager).GetMethod("ChangeConfigurationSystem", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, {clientSystem})
-        For Each setting As SettingElement In CType(ConfigurationManager.GetSection("applicationSettings/RenbeVio.Accounting.My.MySettings"), ClientSettingsSection).Settings
-            RenbeVio.Accounting.My.MySettings.Default(setting.Name) = setting.Value.ValueXml.InnerText
-        Next
-    End Sub
 
     ''' <summary>
     ''' Runs SQL on one of the four databases (accountdb, daassistant, daadmin, dacompany) and returns
