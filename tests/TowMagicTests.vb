@@ -42,15 +42,13 @@ Public Class TowMagicTests
     End Function
 
     ''' <summary>
-    ''' Adds an account paying for the given services with one card, the way the web site signs one up.
+    ''' Adds an account paying for the given services, each with its own card, the way the web site signs one up.
     ''' </summary>
     Private Shared Sub AddAccount(ParamArray services() As AccountService)
-        AccountController.InsertMerchantCredentials("merchant", "key")
-        Dim card As New PaymentMethod With {.PaymentMethodType = PaymentMethodType.VISA,
-            .CreditCard = New CreditCard With {.CardNumber = "4111111111111111", .ExpirationMonth = 12, .ExpirationYear = Date.Today.Year + 2}}
-        Dim account As New Account With {.CompanyName = Unique("TowMagic Co"), .UserName = Unique("tm")}
+        Dim account As Account = NewAccount(services(0).Service)
+        account.AccountServices.Clear()
         For Each accountService In services
-            accountService.PaymentMethod = card
+            accountService.PaymentMethod = NewCard("4111111111111111")
             account.AccountServices.Add(accountService)
         Next
         AccountController.AddAccount(account)
