@@ -181,10 +181,8 @@ Partial Public Class AccountController
 
     Public Shared Sub SetFaxPrice(ByVal faxPrice As Decimal)
 
-        Dim dictionaryItem As Decimal = GetFaxPrice()
-        ' The getter returns 0 both for a missing row and for a stored 0, so either case takes the
-        ' insert path.
-        If dictionaryItem = 0 Then
+        Dim dictionaryItem As List(Of AccountDictionary) = GetDictionaryItems("FaxPrice")
+        If dictionaryItem Is Nothing Then
             InsertDictionaryItem("FaxPrice", faxPrice, "The per fax rate")
         Else
             UpdateDictionaryItem("FaxPrice", faxPrice, "The per fax rate")
@@ -201,8 +199,8 @@ Partial Public Class AccountController
 
     Public Shared Sub SetDAProCallPrice(ByVal daProCallPrice As Decimal)
 
-        Dim dictionaryItem As Decimal = GetDAProCallPrice()
-        If dictionaryItem = 0 Then
+        Dim dictionaryItem As List(Of AccountDictionary) = GetDictionaryItems("DAProCallPrice")
+        If dictionaryItem Is Nothing Then
             InsertDictionaryItem("DAProCallPrice", daProCallPrice, "The per call rate")
         Else
             UpdateDictionaryItem("DAProCallPrice", daProCallPrice, "The per call rate")
@@ -220,8 +218,8 @@ Partial Public Class AccountController
 
     Public Shared Sub SetDACustomerPhoneLocatePrice(ByVal daCustomerPhoneLocatePrice As Decimal)
 
-        Dim dictionaryItem As Decimal = GetDACustomerPhoneLocatePrice()
-        If dictionaryItem = 0 Then
+        Dim dictionaryItem As List(Of AccountDictionary) = GetDictionaryItems("DACustomerPhoneLocatePrice")
+        If dictionaryItem Is Nothing Then
             InsertDictionaryItem("DACustomerPhoneLocatePrice", daCustomerPhoneLocatePrice, "The per customer phone locate rate")
         Else
             UpdateDictionaryItem("DACustomerPhoneLocatePrice", daCustomerPhoneLocatePrice, "The per customer phone locate rate")
