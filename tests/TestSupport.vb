@@ -1,9 +1,29 @@
+Imports System.Configuration
 Imports System.IO
 Imports System.Net
 Imports Npgsql
 
 ' The tests share one set of databases, the stand-ins and the mail folder, so they run one at a time.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+<Assembly: TestFramework("RenbeVio.Accounting.Tests.ConfiguredTestFramework", "RenbeVio.Accounting.Tests")>
+
+''' <summary>
+''' Under vstest on Mono there is no entry assembly, so My.Settings would keep its compiled defaults
+''' (the real service URLs): before any test runs, the library's applicationSettings of this config are
+''' copied onto them.
+''' </summary>
+Public Class ConfiguredTestFramework
+    Inherits Sdk.XunitTestFramework
+
+    Public Sub New(ByVal messageSink As Abstractions.IMessageSink)
+        MyBase.New(messageSink)
+        Dim section = CType(ConfigurationManager.GetSection("applicationSettings/RenbeVio.Accounting.My.MySettings"), ClientSettingsSection)
+        For Each setting As SettingElement In section.Settings
+            RenbeVio.Accounting.My.MySettings.Default(setting.Name) = setting.Value.ValueXml.InnerText
+        Next
+    End Sub
+
+End Class
 
 ''' <summary>
 ''' What the tests need around the library: SQL on the test databases, the mail pickup folder and
@@ -40,11 +60,19 @@ Public Module TestSupport
     End Sub
 
     ''' <summary>
-    ''' The mails written since the last ClearMail, as text with their headers.
+    ''' The mails written since the last ClearMail, as text with their headers. A body that is not
+    ''' plain ASCII (e.g. with the invariant currency sign of ToString("C")) is written base64 and
+    ''' comes back decoded.
     ''' </summary>
     Public Function Mails() As List(Of String)
         Directory.CreateDirectory(MailFolder)
-        Return Directory.GetFiles(MailFolder, "*.eml").Select(Function(f) IO.File.ReadAllText(f)).ToList()
+        Return Directory.GetFiles(MailFolder, "*.eml").Select(Function(f) decoded(IO.File.ReadAllText(f))).ToList()
+    End Function
+
+    Private Function decoded(ByVal mail As String) As String
+        Dim body As Integer = mail.IndexOf(vbCrLf & vbCrLf) + 4
+        If body < 4 OrElse Not mail.Substring(0, body).Contains("Content-Transfer-Encoding: base64") Then Return mail
+        Return mail.Substring(0, body) & Text.Encoding.UTF8.GetString(Convert.FromBase64String(mail.Substring(body)))
     End Function
 
     ''' <summary>
