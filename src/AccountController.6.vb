@@ -282,7 +282,7 @@ Partial Public Class AccountController
         If (prevBillDateTemp = 0) Then
             Return New Date(scheduledBillDate.AddMonths(-1).Year, scheduledBillDate.AddMonths(-1).Month, CInt(billAndNext.Last))
         Else
-            Return New Date(Date.Now.Year, Date.Now.Month, prevBillDateTemp)
+            Return New Date(scheduledBillDate.Year, scheduledBillDate.Month, prevBillDateTemp)
         End If
     End Function
 
