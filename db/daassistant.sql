@@ -10,7 +10,7 @@ CREATE TABLE "DAAUserMC" (
     "UserMC_ID" serial PRIMARY KEY,
     "User_ID" integer NOT NULL,
     "Company_ID" integer NOT NULL DEFAULT 0,
-    "Contractor_ID" text,
+    "Contractor_ID" text NOT NULL,
     "BSMC_ID" integer NOT NULL,
     "DivName" text,
     "MCEnabled" boolean NOT NULL DEFAULT true,

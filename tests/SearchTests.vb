@@ -178,7 +178,7 @@ Public Class SearchTests
         Dim user1 = NewRow("daassistant", "DAAUser", "User_id", "Company", tag & " One")
         Dim user2 = NewRow("daassistant", "DAAUser", "User_id", "Company", tag & " Two")
         For Each division In {New Object() {11, "North"}, New Object() {11, "North"}, New Object() {12, "42"}, New Object() {13, "South"}}
-            Sql("daassistant", "INSERT INTO ""DAAUserMC"" (""User_ID"", ""Company_ID"", ""BSMC_ID"", ""DivName"") VALUES (@p0, @p1, 1, @p2)", user1, division(0), division(1))
+            Sql("daassistant", "INSERT INTO ""DAAUserMC"" (""User_ID"", ""Company_ID"", ""Contractor_ID"", ""BSMC_ID"", ""DivName"") VALUES (@p0, @p1, @p2, 1, @p3)", user1, division(0), Unique("C"), division(1))
         Next
         Dim proCompany = NewRow("daadmin", "DACompany", "BSCompany_ID", "CoName", tag & " Pro")
         Dim starterCompany = NewRow("dacompany", "CompanyInfo", "Company_ID", "CompanyName", tag & " Starter")

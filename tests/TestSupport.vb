@@ -41,11 +41,19 @@ Public Module TestSupport
     End Sub
 
     ''' <summary>
-    ''' The mails written since the last ClearMail, as text with their headers.
+    ''' The mails written since the last ClearMail, as text with their headers. A body that is not
+    ''' plain ASCII (e.g. with the invariant currency sign of ToString("C")) is written base64 and
+    ''' comes back decoded.
     ''' </summary>
     Public Function Mails() As List(Of String)
         Directory.CreateDirectory(MailFolder)
-        Return Directory.GetFiles(MailFolder, "*.eml").Select(Function(f) IO.File.ReadAllText(f)).ToList()
+        Return Directory.GetFiles(MailFolder, "*.eml").Select(Function(f) decoded(IO.File.ReadAllText(f))).ToList()
+    End Function
+
+    Private Function decoded(ByVal mail As String) As String
+        Dim body As Integer = mail.IndexOf(vbCrLf & vbCrLf) + 4
+        If body < 4 OrElse Not mail.Substring(0, body).Contains("Content-Transfer-Encoding: base64") Then Return mail
+        Return mail.Substring(0, body) & Text.Encoding.UTF8.GetString(Convert.FromBase64String(mail.Substring(body)))
     End Function
 
     ''' <summary>
