@@ -24,6 +24,21 @@ Partial Public Class AccountController
         Return dm.GetAccountServices(accountServiceIds)
     End Function
 
+    ''' <summary>
+    ''' The day the account service was last billed on (the date of its latest invoice), or its
+    ''' initial bill date while it has none. Usage is billed from this day up to the next bill date.
+    ''' </summary>
+    Friend Shared Function GetLastBillDate(ByVal accountService As AccountService) As Date
+        Dim accountServiceId As Integer = accountService.Id
+        Using db As New AccountDBEntities()
+            Dim billDates = From lineItems In db.LineItems
+                            Where lineItems.AccountServices.AccountServiceId = accountServiceId
+                            Select lineItems.Invoices.InvoiceDate
+            If billDates.Any() Then Return billDates.Max().Date
+        End Using
+        Return accountService.InitialBillDate
+    End Function
+
 #End Region
 
 #Region " Sorting "

@@ -1,12 +1,10 @@
 Partial Public Class TowMagicPerCallPricingProvider
 
     ''' <summary>
-    ''' Sets the previous bill date of the passed account service: the scheduled bill date before
-    ''' the next one, or the service's initial bill date when the service started after it.
+    ''' Sets the previous bill date of the passed account service: the day it was last billed on.
     ''' </summary>
     Private Sub setPreviousBillDate(ByVal accountService As Objects.AccountService)
-        _previousBillDate = AccountController.GetPreviousBillDate(AccountController.GetNextScheduledBillDate())
-        If accountService.InitialBillDate > _previousBillDate Then _previousBillDate = accountService.InitialBillDate
+        _previousBillDate = AccountController.GetLastBillDate(accountService)
     End Sub
 
     ''' <summary>

@@ -107,7 +107,8 @@ Public Class BillingTests
     <Fact>
     Public Sub DueServicesAreInvoicedAtTheirProvidersChargesAndPaid()
         Dim billing As Boolean = MakeTodayABillDate()
-        Dim window As Date() = BillWindow()
+        Dim initialBillDate As Date = Earlier(AccountController.GetNextScheduledBillDate())
+        Dim window As Date() = BillWindow(initialBillDate)
         Dim company As Integer = NewDACompany(4)
         Dim towUser As Integer = NewId()
         AccountController.SetDAProCallPrice(7D)
@@ -116,7 +117,7 @@ Public Class BillingTests
         Dim pro As AccountService = Priced("DAPro", "DA Pro", company, 0, 0, ">", 1D)
         Dim club As AccountService = Priced("MotorClub", "Motor club", company, 0, 4, "=", 40D)
         Dim tow As AccountService = Priced("TowMagicPerCall", "TowMagic Pro per call", towUser, 0, 1, "=", 20D, 0, "=", 3D)
-        Dim account As Account = AddAccount("Towing", Date.Today.AddYears(1), Earlier(AccountController.GetNextScheduledBillDate()), pro, club, tow)
+        Dim account As Account = AddAccount("Towing", Date.Today.AddYears(1), initialBillDate, pro, club, tow)
         AddWorkOrders(2, window(0).AddHours(1))
         AddLocate(company, window(0).AddHours(1))
         AddCalls(towUser, tow.Id, 7, 2, window(0).AddHours(1))
@@ -145,6 +146,8 @@ Public Class BillingTests
         Assert.Contains("Total: " & total.ToString("0.00"), MailTo(account.CompanyContact.EmailAddress, "payment received"))
         Assert.Contains(String.Format("Invoice {0}, {1:yyyy-MM-dd}, {2}: {3:0.00}", invoice.Id, Date.Today, account.CompanyName, total),
                         MailTo("billing@renbevio.example", "Invoices created and charged"))
+        ' The next bill counts from the day this one was made: nothing is used yet.
+        Assert.Equal(1D, New DAProPricingProvider().CalculateCharge(pro))
     End Sub
 
     <Fact>

@@ -16,7 +16,7 @@ Friend Module PricingData
         For i As Integer = 0 To tiers.Length - 1 Step 3
             service.ServicePricing.Add(New ServicePricing With {.Count = CInt(tiers(i)), .PricingOperator = CStr(tiers(i + 1)), .Price = CDec(tiers(i + 2))})
         Next
-        Return New AccountService With {.Id = NewId(), .Service = service, .BSCId = bscId, .DiscountAmount = discount, .InitialBillDate = New Date(2020, 1, 1)}
+        Return New AccountService With {.Id = NewId(), .Service = service, .BSCId = bscId, .DiscountAmount = discount, .InitialBillDate = FirstBillDate}
     End Function
 
     ''' <summary>A DAAdmin company; its own database is the shared dacompany one.</summary>
@@ -26,9 +26,15 @@ Friend Module PricingData
         Return id
     End Function
 
-    ''' <summary>The previous and current bill dates, the window the providers count in.</summary>
-    Function BillWindow() As Date()
-        Return {AccountController.GetPreviousBillDate(AccountController.GetNextScheduledBillDate()), AccountController.GetNextCalculatedBillDate()}
+    ''' <summary>The initial bill date of the services made by Priced, none of them billed yet.</summary>
+    Friend ReadOnly FirstBillDate As New Date(2020, 1, 1)
+
+    ''' <summary>
+    ''' The window the providers count in: from the day the service was last billed on (its initial
+    ''' bill date while it has no invoice) up to the next calculated bill date.
+    ''' </summary>
+    Function BillWindow(ByVal lastBillDate As Date) As Date()
+        Return {lastBillDate, AccountController.GetNextCalculatedBillDate()}
     End Function
 
     Sub AddWorkOrders(ByVal count As Integer, ByVal [when] As Date)
@@ -114,7 +120,7 @@ Public Class PricingTests
 
     <Fact>
     Public Sub DAProChargesCallsOverTheMinimumPlusCustomerLocates()
-        Dim window As Date() = BillWindow()
+        Dim window As Date() = BillWindow(FirstBillDate)
         Dim company As Integer = NewDACompany(7)
         AddWorkOrders(3, window(0).AddHours(1))
         AddWorkOrders(1, window(0).AddHours(-1))
@@ -138,7 +144,7 @@ Public Class PricingTests
 
     <Fact>
     Public Sub DAProTiersUserCountsAndTheCallCountStartDate()
-        Dim window As Date() = BillWindow()
+        Dim window As Date() = BillWindow(FirstBillDate)
         AccountController.SetDACustomerPhoneLocatePrice(1.25D)
         ' An "=" tier for the user count wins; locates are added and commented alone.
         Dim company As Integer = NewDACompany(3)
@@ -165,7 +171,7 @@ Public Class PricingTests
 
     <Fact>
     Public Sub TowMagicPerCallChargesTheBaseOrEveryCallPlusFaxes()
-        Dim window As Date() = BillWindow()
+        Dim window As Date() = BillWindow(FirstBillDate)
         Dim user As Integer = NewId()
         AccountController.SetFaxPrice(0.5D)
         Dim plan As AccountService = Priced("TowMagicPerCall", "TowMagic Pro per call", user, 0, 5, "=", 100D, 0, "=", 2.5D)
@@ -184,7 +190,7 @@ Public Class PricingTests
 
     <Fact>
     Public Sub TowMagicPlansThatDoNotFitTheCallsAreReported()
-        Dim window As Date() = BillWindow()
+        Dim window As Date() = BillWindow(FirstBillDate)
         Dim user As Integer = NewId()
         Dim pro As AccountService = Priced("TowMagicPerCall", "TowMagic Pro per call", user, 0, 5, "=", 100D, 0, "=", 2.5D)
         AddCalls(user, pro.Id, 3, 2, window(0).AddHours(1))

@@ -1,19 +1,19 @@
-Imports System.IO
 Imports System.Xml.Linq
 
 Public Class QuickBooksTests
 
     ''' <summary>
-    ''' Syncs with a QuickBooks company kept in a temporary file (the stand-in's connection string)
-    ''' and returns that company's XML.
+    ''' The QuickBooks company, kept by the stand-in in a file of the run folder. All tests share it, as
+    ''' they share the billing database whose invoices every sync may take up.
     ''' </summary>
-    Private Shared Function Sync(ByVal company As String) As XElement
-        AccountController.SyncInvoicesWithQuickBooks("", company)
-        Return XElement.Load(company)
-    End Function
+    Private Const Company As String = "/tmp/renbevio/quickbooks-company.xml"
 
-    Private Shared Function NewCompany() As String
-        Return Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xml")
+    ''' <summary>
+    ''' Syncs with the QuickBooks company and returns its XML.
+    ''' </summary>
+    Private Shared Function Sync() As XElement
+        AccountController.SyncInvoicesWithQuickBooks("", Company)
+        Return XElement.Load(Company)
     End Function
 
     <Fact>
@@ -24,44 +24,34 @@ Public Class QuickBooksTests
 
         Dim invoice As Invoice = ChargingTests.NewInvoice("QB-ITEM-7")
         Assert.True(AccountController.IsSyncDataAvailable())
-        Dim company As String = NewCompany()
-        Try
-            Dim qb As XElement = Sync(company)
-            Dim synced As Invoice = AccountController.GetInvoiceById(invoice.Id)
-            Assert.NotEqual("", synced.QuickBooksInvoiceNumber)
-            Dim qbInvoice As XElement = Assert.Single(qb.<Invoice>, Function(i) i.@RefNumber = synced.QuickBooksInvoiceNumber)
-            Assert.Equal(invoice.Account.QuickBooksAccountId, qbInvoice.@CustomerId)
-            Assert.Equal({"QB-ITEM-7:1250"}, qbInvoice.<Item>.Select(Function(i) i.@ItemId & ":" & i.@Amount))
-            Assert.False(synced.QuickBooksPaymentRecorded)
-            Assert.InRange(AccountController.GetLastSyncDate(), DateTime.Now.AddMinutes(-1), DateTime.Now)
-            ' Once synced, only invoices QuickBooks never takes (void ones) can be left without a number.
-            Assert.Equal(CLng(Sql("accountdb", "SELECT count(*) FROM ""Invoices"" WHERE ""QBInvoiceNumber"" = ''")) > 0, AccountController.IsSyncDataAvailable())
-        Finally
-            File.Delete(company)
-        End Try
+        Dim qb As XElement = Sync()
+        Dim synced As Invoice = AccountController.GetInvoiceById(invoice.Id)
+        Assert.NotEqual("", synced.QuickBooksInvoiceNumber)
+        Dim qbInvoice As XElement = Assert.Single(qb.<Invoice>, Function(i) i.@RefNumber = synced.QuickBooksInvoiceNumber)
+        Assert.Equal(invoice.Account.QuickBooksAccountId, qbInvoice.@CustomerId)
+        Assert.Equal({"QB-ITEM-7:1250"}, qbInvoice.<Item>.Select(Function(i) i.@ItemId & ":" & i.@Amount))
+        Assert.False(synced.QuickBooksPaymentRecorded)
+        Assert.InRange(AccountController.GetLastSyncDate(), DateTime.Now.AddMinutes(-1), DateTime.Now)
+        ' Once synced, only invoices QuickBooks never takes (void ones) can be left without a number.
+        Assert.Equal(CLng(Sql("accountdb", "SELECT count(*) FROM ""Invoices"" WHERE ""QBInvoiceNumber"" = ''")) > 0, AccountController.IsSyncDataAvailable())
     End Sub
 
     <Fact>
     Public Sub APaidInvoiceHasItsPaymentRecordedOnce()
         Dim invoice As Invoice = ChargingTests.Charge(True, ChargingTests.NewInvoice())(0)
-        Dim company As String = NewCompany()
-        Try
-            Sync(company)
-            invoice = AccountController.GetInvoiceById(invoice.Id)
-            Assert.True(invoice.QuickBooksPaymentRecorded)
-            ' Synced again after a change, and after losing the recorded flag: QuickBooks already has it.
-            AccountController.SaveInvoice(invoice)
-            Sync(company)
-            Sql("accountdb", "UPDATE ""Invoices"" SET ""QBPaymentRecord"" = false WHERE ""InvoiceId"" = @p0", invoice.Id)
-            Dim payment As XElement = Assert.Single(Sync(company).<Payment>, Function(p) p.@RefNumber = invoice.QuickBooksInvoiceNumber)
-            Assert.Equal(invoice.Account.QuickBooksAccountId, payment.@CustomerId)
-            Assert.Equal("1250", payment.@Amount)
-            Assert.Equal("VISA", payment.@PaymentMethodName)
-            Assert.Equal(invoice.Transactions(0).TransactionDate.ToString("MM/dd/yyyy"), payment.@TransactionDate)
-            Assert.True(AccountController.GetInvoiceById(invoice.Id).QuickBooksPaymentRecorded)
-        Finally
-            File.Delete(company)
-        End Try
+        Sync()
+        invoice = AccountController.GetInvoiceById(invoice.Id)
+        Assert.True(invoice.QuickBooksPaymentRecorded)
+        ' Synced again after a change, and after losing the recorded flag: QuickBooks already has it.
+        AccountController.SaveInvoice(invoice)
+        Sync()
+        Sql("accountdb", "UPDATE ""Invoices"" SET ""QBPaymentRecord"" = false WHERE ""InvoiceId"" = @p0", invoice.Id)
+        Dim payment As XElement = Assert.Single(Sync().<Payment>, Function(p) p.@RefNumber = invoice.QuickBooksInvoiceNumber)
+        Assert.Equal(invoice.Account.QuickBooksAccountId, payment.@CustomerId)
+        Assert.Equal("1250", payment.@Amount)
+        Assert.Equal("VISA", payment.@PaymentMethodName)
+        Assert.Equal(invoice.Transactions(0).TransactionDate.ToString("MM/dd/yyyy"), payment.@TransactionDate)
+        Assert.True(AccountController.GetInvoiceById(invoice.Id).QuickBooksPaymentRecorded)
     End Sub
 
     <Fact>

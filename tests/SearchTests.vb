@@ -228,7 +228,8 @@ Public Class SearchTests
         Dim alpha = NewAccount(tag & " Alpha", Nothing, Uses(service, Card(12, lastName:=payer)))
         Dim beta = NewAccount(tag & " Beta", Nothing, Uses(service, Card(12)))
         Dim qbNumber = Guid.NewGuid().ToString("N")
-        Dim i1 = NewInvoice(alpha, Date.Now.AddDays(-10), InvoiceStatus.Open, qbNumber)
+        ' Void, so no billing run charges it and no QuickBooks sync looks for its made-up number.
+        Dim i1 = NewInvoice(alpha, Date.Now.AddDays(-10), InvoiceStatus.Void, qbNumber)
         Dim i2 = NewInvoice(alpha, Date.Now.AddDays(-40), InvoiceStatus.Paid)
         Dim i3 = NewInvoice(beta, Date.Now.AddDays(-10), InvoiceStatus.Open)
 
@@ -241,7 +242,7 @@ Public Class SearchTests
         Assert.Equal({i2}, InvoiceIds(InvoiceSearchType.InvoiceNumber, i2.ToString()))
 
         Dim found = Invoices(InvoiceSearchType.InvoiceNumber, i1.ToString()).Single()
-        Assert.Equal({alpha.CompanyName, "25", "Open"}, {found.Company, found.InvoiceTotal.ToString("0"), found.InvoiceStatus})
+        Assert.Equal({alpha.CompanyName, "25", "Void"}, {found.Company, found.InvoiceTotal.ToString("0"), found.InvoiceStatus})
     End Sub
 
     <Fact>
