@@ -48,6 +48,18 @@ Namespace Emails
         End Function
 
         ''' <summary>
+        ''' One line for each invoice (number, date, company, total, status), then their count and total.
+        ''' </summary>
+        Public Shared Function InvoiceListText(ByVal invoices As List(Of Invoice)) As String
+            Dim text As New StringBuilder()
+            For Each invoice As Invoice In invoices
+                text.AppendLine(String.Format("Invoice {0}, {1}, {2}: {3} {4}", invoice.Id, DateText(invoice.InvoiceDate), invoice.Account.CompanyName, Money(invoice.InvoiceTotal), invoice.InvoiceStatus))
+            Next
+            text.AppendLine("Invoices: " & invoices.Count & ", total " & Money(invoices.Sum(Function(i) i.InvoiceTotal)))
+            Return text.ToString()
+        End Function
+
+        ''' <summary>
         ''' One line naming the account service, its account and its service.
         ''' </summary>
         Public Shared Function AccountServiceText(ByVal accountService As AccountService) As String

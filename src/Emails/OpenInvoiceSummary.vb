@@ -1,5 +1,4 @@
 Imports System.Net.Mail
-Imports System.Text
 Imports RenbeVio.Accounting.Objects
 
 Namespace Emails
@@ -12,12 +11,7 @@ Namespace Emails
         Public Sub New(ByVal invoices As List(Of Invoice))
             NoticeText.ToBillingStaff(Me)
             Subject = "Open invoices charged again on " & NoticeText.DateText(DateTime.Now) & ": " & invoices.Count
-            Dim text As New StringBuilder()
-            For Each invoice As Invoice In invoices
-                text.AppendLine(String.Format("Invoice {0}, {1}, {2}: {3} {4}", invoice.Id, NoticeText.DateText(invoice.InvoiceDate), invoice.Account.CompanyName, NoticeText.Money(invoice.InvoiceTotal), invoice.InvoiceStatus))
-            Next
-            text.AppendLine("Invoices: " & invoices.Count & ", total " & NoticeText.Money(invoices.Sum(Function(i) i.InvoiceTotal)))
-            Body = text.ToString()
+            Body = NoticeText.InvoiceListText(invoices)
         End Sub
 
     End Class
