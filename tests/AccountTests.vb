@@ -41,6 +41,28 @@ Public Class AccountTests
     End Sub
 
     ''' <summary>
+    ''' The service kinds of GetPayingCustomers: every service, Dispatch Anywhere by display text,
+    ''' TowMagic by name; a Connected service does not make a paying customer.
+    ''' </summary>
+    <Fact>
+    Public Sub PayingCustomersAreFoundByServiceKind()
+        Dim service As New Service With {.ServiceName = Unique("TowMagic"), .DisplayText = Unique("Dispatch Anywhere")}
+        AccountController.AddService(service)
+        Dim paying As Account = NewAccount(service)
+        AccountController.AddAccount(paying)
+        Dim connected As Account = NewAccount(service)
+        connected.AccountServices(0).ServiceStatus = ServiceStatus.Connected
+        AccountController.AddAccount(connected)
+
+        For Each kind In {Enums.Services.trackVia, Enums.Services.DispatchAnywhere, Enums.Services.TowMagic}
+            Dim customers As List(Of Account) = AccountController.GetPayingCustomers(kind)
+            Assert.Contains(customers, Function(a) a.Id = paying.Id)
+            Assert.DoesNotContain(customers, Function(a) a.Id = connected.Id)
+            Assert.Equal(customers.OrderBy(Function(a) a.CompanyName, StringComparer.CurrentCultureIgnoreCase).Select(Function(a) a.Id), customers.Select(Function(a) a.Id))
+        Next
+    End Sub
+
+    ''' <summary>
     ''' UpdateAccount adds a new payment method to the gateway, sends a changed card number to it,
     ''' and leaves an unchanged one alone; each is stored masked. A card shared by two services is
     ''' one payment method, so a change made through either service is kept.
