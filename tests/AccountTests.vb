@@ -27,8 +27,8 @@ Public Class AccountTests
         Assert.True(AccountController.CheckUserName(Unique("free")))
         Assert.Equal(account.Id, Assert.Single(AccountController.GetPayingCustomers(service.Id)).Id)
 
-        loaded.CompanyContact.LastName = "Roe"
-        AccountController.UpdateContact(loaded.CompanyContact)
+        ' A contact posted back by the web site is a new object that carries the id of its row.
+        AccountController.UpdateContact(New Contact With {.Id = loaded.CompanyContact.Id, .FirstName = "Pat", .LastName = "Roe"})
         Assert.Equal("Roe", AccountController.GetContactById(loaded.CompanyContact.Id).LastName)
 
         loaded.CompanyName = Unique("Renamed")

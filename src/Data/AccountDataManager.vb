@@ -114,11 +114,11 @@ Namespace Data
         End Sub
 
         ''' <summary>
-        ''' Copies the contact onto its row, adding a row when the contact is new.
+        ''' Copies the contact onto its row, adding a row when there is none yet.
         ''' </summary>
         Private Function contactRow(ByVal context As AccountDBEntities, ByVal row As Contacts, ByVal contact As Contact) As Contacts
             If contact Is Nothing Then Return row
-            If row Is Nothing OrElse contact.IsNew Then
+            If row Is Nothing Then
                 row = New Contacts
                 context.Contacts.Add(row)
             End If
@@ -145,7 +145,7 @@ Namespace Data
 
         Private Function addressRow(ByVal context As AccountDBEntities, ByVal row As Addresses, ByVal address As Address) As Addresses
             If address Is Nothing Then Return row
-            If row Is Nothing OrElse address.IsNew Then
+            If row Is Nothing Then
                 row = New Addresses
                 context.Addresses.Add(row)
             End If
