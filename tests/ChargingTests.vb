@@ -5,15 +5,11 @@ Public Class ChargingTests
     ''' service has the given QuickBooks product id, made the way the web site makes them.
     ''' </summary>
     Friend Shared Function NewInvoice(Optional ByVal qbProductId As String = "QB-ITEM") As Invoice
-        AccountController.InsertMerchantCredentials("merchant-E", "key-E")
         Dim service As New Service With {.ServiceName = Unique("Service"), .DisplayText = Unique("Display"), .QuickBooksProductId = qbProductId}
         AccountController.AddService(service)
-        Dim account As New Account With {.CompanyName = Unique("Company"), .UserName = Unique("user"), .Password = "secret", .QuickBooksAccountId = Unique("QBC")}
-        account.CompanyContact = New Contact With {.FirstName = "Kim", .LastName = "Roe", .EmailAddress = Guid.NewGuid().ToString("N") & "@example.com", .PrimaryPhone = "5551234567"}
-        account.CompanyAddress = New Address With {.Line1 = "2 Elm St", .City = "Salem", .State = "OR", .ZipCode = "97301", .Country = "US"}
-        account.AccountServices.Add(New AccountService With {.Service = service, .InitialBillDate = Date.Today, .PaymentMethod = New PaymentMethod With {
-            .PaymentMethodType = PaymentMethodType.VISA, .CreditCard = New CreditCard With {.CardNumber = "4111111111111111", .ExpirationMonth = 12, .ExpirationYear = Date.Today.Year + 1},
-            .BillingContact = New Contact With {.FirstName = "Kim", .LastName = "Roe"}, .BillingAddress = New Address With {.Line1 = "2 Elm St", .City = "Salem", .State = "OR", .ZipCode = "97301", .Country = "US"}}})
+        Dim account As Account = NewAccount(service)
+        account.QuickBooksAccountId = Unique("QBC")
+        account.CompanyContact.EmailAddress = Guid.NewGuid().ToString("N") & "@example.com"
         AccountController.AddAccount(account)
 
         account = AccountController.GetAccountById(account.Id)
