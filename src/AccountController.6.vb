@@ -224,7 +224,9 @@ Partial Public Class AccountController
         For i As Integer = 0 To billAndNext.Length
             billDateTemp = Convert.ToInt32(billAndNext(i))
 
-            If billDay = billDateTemp Then
+            ' The first listed day on or after today is this month's next bill date; with "5,20"
+            ' and today the 3rd, this gives the 5th.
+            If billDay <= billDateTemp Then
                 ' Every listed day must exist in the current month, or the Date constructor
                 ' throws.
                 Return New Date(Date.Now.Year, Date.Now.Month, billDateTemp)
@@ -239,10 +241,10 @@ Partial Public Class AccountController
                     Return New Date(Date.Now.Year, Date.Now.Month, nextBillDateTemp)
                 End If
             Else
-                ' Past the last listed day, this returns the 1st of next month whatever the first
-                ' entry is; AddMonths carries the year over in December.
+                ' Past the last listed day, this returns the first listed day of next month;
+                ' AddMonths carries the year over in December.
                 nextDateTemp = Date.Now.AddMonths(1)
-                Return New Date(nextDateTemp.Year, Date.Now.AddMonths(1).Month, 1)
+                Return New Date(nextDateTemp.Year, Date.Now.AddMonths(1).Month, Convert.ToInt32(billAndNext(0)))
             End If
 
         Next
@@ -267,18 +269,20 @@ Partial Public Class AccountController
 
         Dim billAndNext = My.Settings.ScheduledBillDates.Split(",")
 
-        For i As Integer = 0 To billAndNext.Length
+        For i As Integer = 0 To billAndNext.Length - 1
             billDateTemp = Convert.ToInt32(billAndNext(i))
 
-            If scheduledBillDate.Day = billDateTemp Then
+            ' A date moved off its listed day, such as to the Friday before a weekend, stops at the
+            ' next listed day, so the previous one is the last listed day before the date.
+            If scheduledBillDate.Day <= billDateTemp Then
                 Exit For
             End If
 
             prevBillDateTemp = billDateTemp
         Next
 
-        ' Zero means the scheduled day matched the first entry, so the last entry of the previous
-        ' month is used. With "1,15" and 1 March, this gives 15 February.
+        ' Zero means the scheduled day is on or before the first entry, so the last entry of the
+        ' previous month is used. With "1,15" and 1 March, this gives 15 February.
         If (prevBillDateTemp = 0) Then
             Return New Date(scheduledBillDate.AddMonths(-1).Year, scheduledBillDate.AddMonths(-1).Month, CInt(billAndNext.Last))
         Else

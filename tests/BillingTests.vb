@@ -83,18 +83,24 @@ Public Class BillingTests
         Assert.Equal({1, 5, 10, 15, 20, 25}, AccountController.GetBillingDays())
         Assert.Equal(New Date(2027, 3, 10), AccountController.GetPreviousBillDate(New Date(2027, 3, 15)))
         Assert.Equal(New Date(2026, 12, 25), AccountController.GetPreviousBillDate(New Date(2027, 1, 1)))
+        ' A date moved off its listed day (the 15th, onto Friday the 12th).
+        Assert.Equal(New Date(2027, 3, 10), AccountController.GetPreviousBillDate(New Date(2027, 3, 12)))
 
-        ' The scheduled date is the next listed day, or the 1st of next month; the calculated one is
-        ' the last business day on or before it.
+        ' The scheduled date is the next listed day, or the first listed day of next month; the
+        ' calculated one is the last business day on or before it.
         Dim today As Date = Date.Today
         Dim schedules As New List(Of String) From {"1,5,10,15,20,25", "1"}
         For day As Integer = Math.Max(2, today.Day) To Date.DaysInMonth(today.Year, today.Month)
             schedules.Add("1," & day)
         Next
+        For day As Integer = 2 To 28
+            schedules.Add(CStr(day))
+        Next
         For Each schedule As String In schedules
             _settings("ScheduledBillDates") = schedule
-            Dim later = schedule.Split(","c).Select(AddressOf Integer.Parse).Where(Function(d) d >= today.Day)
-            Dim scheduled As Date = If(later.Any(), New Date(today.Year, today.Month, later.First()), New Date(today.Year, today.Month, 1).AddMonths(1))
+            Dim days = schedule.Split(","c).Select(AddressOf Integer.Parse)
+            Dim later = days.Where(Function(d) d >= today.Day)
+            Dim scheduled As Date = If(later.Any(), New Date(today.Year, today.Month, later.First()), New Date(today.Year, today.Month, days.First()).AddMonths(1))
             Assert.Equal(scheduled, AccountController.GetNextScheduledBillDate())
             Dim calculated As Date = scheduled
             Do While calculated.DayOfWeek = DayOfWeek.Saturday OrElse calculated.DayOfWeek = DayOfWeek.Sunday OrElse holidays.IsHoliday(calculated)
