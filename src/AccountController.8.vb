@@ -35,9 +35,9 @@ Partial Public Class AccountController
   End Function
 
   ''' <summary>
-  ''' Splits on single spaces. Two parts are first and last name; otherwise the parts are first,
-  ''' middle and last, and any parts after the third are ignored. Returns the first matching contact
-  ''' that has an admin user, or Nothing.
+  ''' Splits on single spaces. One part is a first name with an empty last name; two parts are first
+  ''' and last name; otherwise the parts are first, middle and last, and any parts after the third
+  ''' are ignored. Returns the first matching contact that has an admin user, or Nothing.
   ''' </summary>
   Public Shared Function GetAccountManagerByName(name As String) As Contact
     Dim dtm As New AccountDataManager
@@ -50,10 +50,12 @@ Partial Public Class AccountController
     If accountMgrName.Count = 2 Then
       AccountMgrFirstName = accountMgrName(0)
       AccountMgrLastName = accountMgrName(1)
-    Else
+    ElseIf accountMgrName.Count > 2 Then
       AccountMgrFirstName = accountMgrName(0)
       AccountMgrMiddleName = accountMgrName(1)
       AccountMgrLastName = accountMgrName(2)
+    Else
+      AccountMgrFirstName = accountMgrName(0)
     End If
 
     Dim listContactIds As List(Of Integer)

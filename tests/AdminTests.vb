@@ -23,6 +23,7 @@ Public Class AdminTests
         Assert.Equal(ann.Id, AccountController.GetAccountManagerByName("Ann M " & lastName).Id)
         Assert.Equal(ann.Id, AccountController.GetAccountManagerByName("Ann Marie " & lastName).Id)
         Assert.Null(AccountController.GetAccountManagerByName("Ann Mary " & lastName))
+        Assert.Null(AccountController.GetAccountManagerByName(lastName))
 
         ' An account managed by Ann.
         Dim account As Account = NewAccount(NewService())
