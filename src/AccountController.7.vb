@@ -27,7 +27,7 @@ Partial Public Class AccountController
                 Next
             End If
         Catch ex As Exception
-
+            BeaconException.HandledExceptionManager.SendEmail(ex)
         End Try
     End Sub
 
@@ -116,9 +116,9 @@ Partial Public Class AccountController
 
                 End If
                 tran.TransactionDate = DateTime.Now
-                ' transId must hold integer text here; "0" for expired invoices. If the conversion
-                ' throws, the outer handler runs, and the invoice is neither saved nor emailed.
-                tran.GatewayTransactionId = CType(transId, Integer)
+                ' transId holds the order number, "0" for expired invoices, or stays empty when the
+                ' payment failed before an order number was taken; an empty one is stored as 0.
+                tran.GatewayTransactionId = If(transId = String.Empty, 0, CType(transId, Integer))
                 tran.TransactionAmount = invoice.InvoiceTotal
                 tran.TransactionType = TransactionType.Invoice
 
