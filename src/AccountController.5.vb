@@ -151,20 +151,28 @@ Partial Public Class AccountController
     End Function
 
 #Region "Order Number"
+    ''' <summary>The key of the PostgreSQL advisory lock that GetOrderNumber holds.</summary>
+    Private Const OrderNumberLockKey As Long = 1
     ''' <summary>
     ''' Returns the stored number and stores the next one. A stored "41" returns "41" and leaves 42.
     ''' With no row it returns "1" and stores 2. A non-numeric stored value makes Convert.ToInt32
-    ''' throw.
+    ''' throw. Concurrent callers, in this process or another, take turns through a database lock,
+    ''' so no two get the same number.
     ''' </summary>
     Private Shared Function GetOrderNumber() As String
         Dim intOrderNumber As Integer = 1
 
-        Dim orderNumbers As List(Of AccountDictionary) = GetDictionaryItems("OrderNumber")
-        If orderNumbers IsNot Nothing Then
-            intOrderNumber = Convert.ToInt32(orderNumbers.First.Value)
-        End If
+        ' The lock is held until lockDb's transaction ends at End Using.
+        Using lockDb As New AccountDBEntities, orderLock = lockDb.Database.BeginTransaction()
+            lockDb.Database.ExecuteSqlRaw("SELECT pg_advisory_xact_lock({0})", OrderNumberLockKey)
 
-        UpdateDictionaryItem("OrderNumber", intOrderNumber + 1, "The current order number.")
+            Dim orderNumbers As List(Of AccountDictionary) = GetDictionaryItems("OrderNumber")
+            If orderNumbers IsNot Nothing Then
+                intOrderNumber = Convert.ToInt32(orderNumbers.First.Value)
+            End If
+
+            UpdateDictionaryItem("OrderNumber", intOrderNumber + 1, "The current order number.")
+        End Using
 
         Return intOrderNumber.ToString
     End Function

@@ -84,6 +84,36 @@ Public Class ChargingTests
         Assert.Equal("Not Processed Because of Expired Credit Card.", tran.Description)
         Assert.Equal((last.GatewayTransactionId + 1).ToString(), CStr(Sql("accountdb", "SELECT ""Value"" FROM ""AccountDictionary"" WHERE ""Name"" = 'OrderNumber'")))
         Assert.Contains("Invoice number: " & expired.Id, MailTo(expired))
+
+        ' A payment that fails before it takes an order number still stores the invoice with its
+        ' failed transaction; an internal error mails the customer nothing.
+        Sql("accountdb", "UPDATE ""AccountDictionary"" SET ""Value"" = 'none' WHERE ""Name"" = 'OrderNumber'")
+        Try
+            ClearMail()
+            invoices = Charge(True, NewInvoice())
+        Finally
+            Sql("accountdb", "UPDATE ""AccountDictionary"" SET ""Value"" = @p0 WHERE ""Name"" = 'OrderNumber'", (last.GatewayTransactionId + 1).ToString())
+        End Try
+        Assert.Equal(InvoiceStatus.Open, invoices(0).InvoiceStatus)
+        tran = Assert.Single(invoices(0).Transactions)
+        Assert.False(tran.IsSuccessful)
+        Assert.Equal(0, tran.GatewayTransactionId)
+        Assert.StartsWith("Internal System Error: ", tran.Description)
+        Assert.DoesNotContain(Mails(), Function(m) m.Contains("To: " & invoices(0).Account.CompanyContact.EmailAddress))
+    End Sub
+
+    <Fact>
+    Public Sub PaymentsMadeAtTheSameTimeTakeDifferentOrderNumbers()
+        Dim invoice As Invoice = NewInvoice()
+        Dim orderNumbers(11) As String
+        Parallel.For(0, orderNumbers.Length, New ParallelOptions With {.MaxDegreeOfParallelism = 4},
+            Sub(i)
+                Try
+                    AccountController.ProcessPayment(invoice.Account, invoice.PaymentMethod, 1D, orderNumbers(i))
+                Catch declined As SagePaymentsException
+                End Try
+            End Sub)
+        Assert.Equal(orderNumbers.Length, orderNumbers.Distinct().Count())
     End Sub
 
 End Class
