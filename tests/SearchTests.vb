@@ -259,10 +259,13 @@ Public Class SearchTests
         Assert.Equal({recent}, InvoiceIds(InvoiceSearchType.AccountId, id, startDate:=fromDate, endDate:=toDate))
         Assert.Equal({recent}, InvoiceIds(InvoiceSearchType.BillTo, "Pat " & payer, startDate:=fromDate, endDate:=toDate))
         Assert.Equal({future, old, recent}, InvoiceIds(InvoiceSearchType.AccountId, id, startDate:=fromDate))
+        InCulture("en-GB", Sub() Assert.Equal({future, old, recent}, InvoiceIds(InvoiceSearchType.AccountId, id)))
         Assert.Empty(InvoiceIds(InvoiceSearchType.BillTo, payer))
 
         Assert.Equal({future, recent}, InvoiceIds(InvoiceSearchType.AccountId, id, InvoiceSearchOptions.Open))
         Assert.Equal({old}, InvoiceIds(InvoiceSearchType.AccountId, id, InvoiceSearchOptions.Closed))
+        ' The option picks from all matches before they are cut to the result count.
+        Assert.Equal({old}, InvoiceIds(InvoiceSearchType.AccountId, id, InvoiceSearchOptions.Closed, resultCount:=1))
         Dim pending = Invoices(InvoiceSearchType.AccountId, id, InvoiceSearchOptions.Pending).Single()
         Assert.Equal({future.ToString(), "Pending"}, {pending.InvoiceId.ToString(), pending.InvoiceStatus})
 

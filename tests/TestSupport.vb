@@ -68,6 +68,19 @@ Public Module TestSupport
     ''' <summary>
     ''' A name no other test run has used.
     ''' </summary>
+    ''' <summary>
+    ''' Runs the action under the named culture, then gives the thread its own culture back.
+    ''' </summary>
+    Public Sub InCulture(ByVal name As String, ByVal action As Action)
+        Dim own As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo(name)
+        Try
+            action()
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = own
+        End Try
+    End Sub
+
     Public Function Unique(ByVal prefix As String) As String
         Return prefix & " " & Guid.NewGuid().ToString("N").Substring(0, 8)
     End Function

@@ -22,9 +22,14 @@ Class InvoiceSearchProvider
             ' still match.
             endDate = searchCriteria.EndDate.Value.AddDays(1)
         Else
-            startDate = DateTime.Parse("01/01/1753")
-            endDate = DateTime.Parse("12/31/9999")
+            startDate = DateTime.Parse("01/01/1753", Globalization.CultureInfo.InvariantCulture)
+            endDate = DateTime.Parse("12/31/9999", Globalization.CultureInfo.InvariantCulture)
         End If
+
+        ' The Open, Closed and Pending filters below run in memory, so a query read for them is cut to
+        ' ResultCount only by the trim at the end; a count of 0 still finds nothing.
+        Dim takeCount As Integer = searchCriteria.ResultCount
+        If searchCriteria.SearchOptions >= SearchOptions.InvoiceSearchOptions.Open AndAlso takeCount > 0 Then takeCount = Integer.MaxValue
 
         invoices = New Generic.List(Of DataEntities.Invoices)
 
@@ -41,14 +46,14 @@ Class InvoiceSearchProvider
             Case SearchType.InvoiceSearchType.AccountId
                 Dim invoicesQuery As IQueryable(Of DataEntities.Invoices) = dc.Invoices.Include("Accounts")
 
-                Dim t = (From invoice In invoicesQuery Where invoice.InvoiceDate >= startDate AndAlso invoice.InvoiceDate < endDate AndAlso invoice.Accounts.AccountId = searchCriteria.SearchValue Order By invoice.InvoiceId Descending Select invoice).Take((searchCriteria.ResultCount))
+                Dim t = (From invoice In invoicesQuery Where invoice.InvoiceDate >= startDate AndAlso invoice.InvoiceDate < endDate AndAlso invoice.Accounts.AccountId = searchCriteria.SearchValue Order By invoice.InvoiceId Descending Select invoice).Take(takeCount)
 
                 invoices = t.ToList
 
             Case SearchType.InvoiceSearchType.CompanyName
                 Dim invoicesQuery As IQueryable(Of DataEntities.Invoices) = dc.Invoices.Include("Accounts")
 
-                Dim t = (From invoice In invoicesQuery Where invoice.InvoiceDate >= startDate AndAlso invoice.InvoiceDate < endDate AndAlso invoice.Accounts.CompanyName.Contains(searchCriteria.SearchValue) Order By invoice.InvoiceId Descending Select invoice).Take((searchCriteria.ResultCount))
+                Dim t = (From invoice In invoicesQuery Where invoice.InvoiceDate >= startDate AndAlso invoice.InvoiceDate < endDate AndAlso invoice.Accounts.CompanyName.Contains(searchCriteria.SearchValue) Order By invoice.InvoiceId Descending Select invoice).Take(takeCount)
 
                 invoices = t.ToList
 
@@ -56,7 +61,7 @@ Class InvoiceSearchProvider
 
                 Dim invoicesQuery As IQueryable(Of DataEntities.Invoices) = dc.Invoices.Include("Accounts")
 
-                Dim t = (From invoice In invoicesQuery Where invoice.InvoiceDate >= startDate AndAlso invoice.InvoiceDate < endDate AndAlso invoice.QBInvoiceNumber = searchCriteria.SearchValue Order By invoice.InvoiceId Descending Select invoice).Take((searchCriteria.ResultCount))
+                Dim t = (From invoice In invoicesQuery Where invoice.InvoiceDate >= startDate AndAlso invoice.InvoiceDate < endDate AndAlso invoice.QBInvoiceNumber = searchCriteria.SearchValue Order By invoice.InvoiceId Descending Select invoice).Take(takeCount)
 
                 invoices = t.ToList
 
@@ -75,7 +80,7 @@ Class InvoiceSearchProvider
                                     lineItems.AccountServices.AccountPaymentMethods.Contacts.FirstName = firstName AndAlso _
                                     lineItems.AccountServices.AccountPaymentMethods.Contacts.LastName = lastName AndAlso _
                                     lineItems.Invoices.InvoiceDate >= startDate AndAlso lineItems.Invoices.InvoiceDate < endDate _
-                            Select inv = lineItems.Invoices).Take(searchCriteria.ResultCount)
+                            Select inv = lineItems.Invoices).Take(takeCount)
 
 
                     invoices = t.ToList
@@ -87,7 +92,7 @@ Class InvoiceSearchProvider
                               lineItems.AccountPaymentMethods.Contacts.FirstName = firstName AndAlso _
                               lineItems.AccountPaymentMethods.Contacts.LastName = lastName AndAlso _
                               lineItems.Invoices.InvoiceDate >= startDate AndAlso lineItems.Invoices.InvoiceDate < endDate _
-                   Select inv = lineitems.Invoices).Take(searchCriteria.ResultCount)
+                   Select inv = lineitems.Invoices).Take(takeCount)
 
 
                     invoices.AddRange(t.ToList)
@@ -115,12 +120,12 @@ Class InvoiceSearchProvider
                 Dim invoicesQuery As IQueryable(Of DataEntities.Invoices) = dc.Invoices.Include("Accounts")
 
                 ' This branch matches on InvoiceId and does not apply the date range.
-                Dim t = (From invoice In invoicesQuery Where invoice.InvoiceId = searchCriteria.SearchValue Order By invoice.InvoiceId Descending Select invoice).Take((searchCriteria.ResultCount))
+                Dim t = (From invoice In invoicesQuery Where invoice.InvoiceId = searchCriteria.SearchValue Order By invoice.InvoiceId Descending Select invoice).Take(takeCount)
 
                 invoices = t.ToList()
         End Select
 
-        ' These filters run in memory after Take, so fewer than ResultCount results can come back.
+        ' These filters run in memory, before the trim to ResultCount at the end.
         If invoices.Count > 0 Then
             If searchCriteria.SearchOptions = SearchOptions.InvoiceSearchOptions.Open Then
 
