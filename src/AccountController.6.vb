@@ -94,9 +94,8 @@ Partial Public Class AccountController
     Public Shared Sub SyncInvoicesWithQuickBooks(ByVal qbConfig As String, ByVal qbConnection As String)
         Dim quickBooksController As QuickBooksSyncController = New QuickBooksSyncController(qbConfig, qbConnection)
 
-        ' GetLastSyncDate reads this back with Date.Parse under the current culture, so the stored
-        ' format must stay parseable there.
-        If quickBooksController.SyncInvoices Then UpdateDictionaryItem("SyncDate", Date.Now.ToString("MM/dd/yyyy hh:mm:ss.fff tt"), "Last Quickbooks Sync")
+        ' GetLastSyncDate reads this back under the invariant culture, whatever the server's culture.
+        If quickBooksController.SyncInvoices Then UpdateDictionaryItem("SyncDate", Date.Now.ToString("MM/dd/yyyy hh:mm:ss.fff tt", Globalization.CultureInfo.InvariantCulture), "Last Quickbooks Sync")
 
     End Sub
 
@@ -106,7 +105,7 @@ Partial Public Class AccountController
 
         Dim syncDateList As List(Of AccountDictionary) = getDictionaryItems("SyncDate")
         If syncDateList IsNot Nothing Then
-            If syncDateList.Count > 0 Then syncDate = Date.Parse(syncDateList.First.Value)
+            If syncDateList.Count > 0 Then syncDate = Date.Parse(syncDateList.First.Value, Globalization.CultureInfo.InvariantCulture)
         End If
 
         Return syncDate

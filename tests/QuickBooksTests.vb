@@ -32,6 +32,11 @@ Public Class QuickBooksTests
         Assert.Equal({"QB-ITEM-7:1250"}, qbInvoice.<Item>.Select(Function(i) i.@ItemId & ":" & i.@Amount))
         Assert.False(synced.QuickBooksPaymentRecorded)
         Assert.InRange(AccountController.GetLastSyncDate(), DateTime.Now.AddMinutes(-1), DateTime.Now)
+        ' A server whose culture puts the day first reads back the date it stored.
+        InCulture("en-GB", Sub()
+                               Sync()
+                               Assert.InRange(AccountController.GetLastSyncDate(), DateTime.Now.AddMinutes(-1), DateTime.Now)
+                           End Sub)
         ' Once synced, only invoices QuickBooks never takes (void ones) can be left without a number.
         Assert.Equal(CLng(Sql("accountdb", "SELECT count(*) FROM ""Invoices"" WHERE ""QBInvoiceNumber"" = ''")) > 0, AccountController.IsSyncDataAvailable())
     End Sub
