@@ -52,25 +52,27 @@ Partial Public Class AccountController
     End Function
 
     Public Shared Function GetUnassignedContractorIds()
-        Dim db As New DAAssistantEntities
-        ' A row with a null AccountServiceId counts as not linked. The highest User_ID comes
-        ' first, and the contractor id is returned under the name value.
-        Dim ids = (From userMC In db.DAAUserMC
-                  Where userMC.AccountServiceId Is Nothing
-                  Order By userMC.User_ID Descending _
-                  Select New With {.value = userMC.Contractor_ID, .BSMC_ID = userMC.BSMC_ID, .User_ID = userMC.User_ID, .Name = userMC.DivName}).ToList()
+        Using db As New DAAssistantEntities
+            ' A row with a null AccountServiceId counts as not linked. The highest User_ID comes
+            ' first, and the contractor id is returned under the name value.
+            Dim ids = (From userMC In db.DAAUserMC
+                      Where userMC.AccountServiceId Is Nothing
+                      Order By userMC.User_ID Descending _
+                      Select New With {.value = userMC.Contractor_ID, .BSMC_ID = userMC.BSMC_ID, .User_ID = userMC.User_ID, .Name = userMC.DivName}).ToList()
 
-        Return ids
+            Return ids
+        End Using
     End Function
 
     Public Shared Function GetUnassignedContractorIdsByUserId(userId As Int32)
-        Dim db As New DAAssistantEntities
-        Dim ids = (From userMC In db.DAAUserMC
-                  Where userMC.AccountServiceId Is Nothing And userMC.User_ID = userId
-                  Order By userMC.User_ID Descending _
-                  Select New With {.value = userMC.Contractor_ID, .BSMC_ID = userMC.BSMC_ID, .User_ID = userMC.User_ID, .Name = userMC.DivName}).ToList()
+        Using db As New DAAssistantEntities
+            Dim ids = (From userMC In db.DAAUserMC
+                      Where userMC.AccountServiceId Is Nothing And userMC.User_ID = userId
+                      Order By userMC.User_ID Descending _
+                      Select New With {.value = userMC.Contractor_ID, .BSMC_ID = userMC.BSMC_ID, .User_ID = userMC.User_ID, .Name = userMC.DivName}).ToList()
 
-        Return ids
+            Return ids
+        End Using
     End Function
 
 #End Region

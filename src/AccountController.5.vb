@@ -136,18 +136,19 @@ Partial Public Class AccountController
     End Sub
 
     Private Shared Function GetDictionaryItems(nameKey As String) As List(Of AccountDictionary)
-        Dim accountDb As New AccountDBEntities
+        Using accountDb As New AccountDBEntities
 
 
-        Dim entries As IQueryable(Of AccountDictionary) = (From dictionary As AccountDictionary In accountDb.AccountDictionary _
-                                                           Where dictionary.Name = nameKey _
-                                                           Select dictionary)
-        If entries.Count > 0 Then
-            Return entries.ToList()
-        Else
-            ' No match returns Nothing rather than an empty list, so callers test IsNot Nothing.
-            Return Nothing
-        End If
+            Dim entries As IQueryable(Of AccountDictionary) = (From dictionary As AccountDictionary In accountDb.AccountDictionary _
+                                                               Where dictionary.Name = nameKey _
+                                                               Select dictionary)
+            If entries.Count > 0 Then
+                Return entries.ToList()
+            Else
+                ' No match returns Nothing rather than an empty list, so callers test IsNot Nothing.
+                Return Nothing
+            End If
+        End Using
     End Function
 
 #Region "Order Number"

@@ -33,24 +33,25 @@ Public Class MotorClubBillingProvider
     ''' else zero.
     ''' </summary>
     Public Function CalculateCharge(ByVal accountService As AccountService) As Decimal Implements IPricingProvider.CalculateCharge
-        Dim entity As New DAAdminEntities
-        Dim adminCount = From admin In entity.DACompany Where admin.BSCompany_ID = accountService.BSCId Select admin.CoDAUserCount
-        If adminCount.Count > 0 Then
-            Dim ADMINTotal As Short? = adminCount.First
-            If ADMINTotal.HasValue Then
-                Dim pricing = (From sp In accountService.Service.ServicePricing Where sp.Count = adminCount.First AndAlso sp.PricingOperator = "=" Select sp.Price)
-                If pricing.Count() = 0 Then
-                    Dim greaterPricing = (From sp In accountService.Service.ServicePricing Where sp.PricingOperator = ">" Select sp)
-                    ' Used only when exactly one ">" tier exists; none or several fall through to
-                    ' zero.
-                    If greaterPricing.Count = 1 Then
-                        Return greaterPricing.First.Price
+        Using entity As New DAAdminEntities
+            Dim adminCount = From admin In entity.DACompany Where admin.BSCompany_ID = accountService.BSCId Select admin.CoDAUserCount
+            If adminCount.Count > 0 Then
+                Dim ADMINTotal As Short? = adminCount.First
+                If ADMINTotal.HasValue Then
+                    Dim pricing = (From sp In accountService.Service.ServicePricing Where sp.Count = adminCount.First AndAlso sp.PricingOperator = "=" Select sp.Price)
+                    If pricing.Count() = 0 Then
+                        Dim greaterPricing = (From sp In accountService.Service.ServicePricing Where sp.PricingOperator = ">" Select sp)
+                        ' Used only when exactly one ">" tier exists; none or several fall through to
+                        ' zero.
+                        If greaterPricing.Count = 1 Then
+                            Return greaterPricing.First.Price
+                        End If
+                    Else
+                        Return pricing.First
                     End If
-                Else
-                    Return pricing.First
                 End If
             End If
-        End If
+        End Using
         Return decimal.Zero
     End Function
 End Class

@@ -88,6 +88,8 @@ Partial Public Class TowMagicPerCallPricingProvider
         'Create a temporary list so that if enumerated upon, re-evaluation of 
         'the query doesn't occur
         Dim callsList = callQuery.ToList
+        ' The calls are in memory now, so the context and its connection are released.
+        domEntities.Dispose()
 
         'Get the call count for TowMagic
         _callCount = callsList.Distinct().Count()
