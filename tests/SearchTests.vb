@@ -213,7 +213,7 @@ Public Class SearchTests
             Assert.Equal({newer & " " & tag & " Newer"}, Companies(c(0), tag & " Newer", CompanySearchOptions.IncludeDefualtResults, 2))
         Next
         ' Divisions are listed by a numeric user id.
-        Assert.Throws(Of FormatException)(Function() Companies(CompanySearchType.TowMagicSubSearch, "abc"))
+        Assert.Empty(Companies(CompanySearchType.TowMagicSubSearch, "abc"))
     End Sub
 
 #End Region

@@ -48,9 +48,9 @@ Namespace Search
                 Case SearchType.CompanySearchType.TowMagicSubSearch
                     Dim assistantContext As New DataEntities.DAAssistantEntities
                     ' Here the search value must be a whole number, the user id whose divisions
-                    ' are listed. Convert.ToInt32 throws FormatException on text such as "abc" and
-                    ' OverflowException past Int32 range.
-                    Dim companyId As Integer = Convert.ToInt32(searchCriteria.SearchValue)
+                    ' are listed. Text such as "abc", or a number past Int32 range, lists none.
+                    Dim companyId As Integer
+                    If Not Integer.TryParse(searchCriteria.SearchValue, companyId) Then Exit Select
                     Dim results1 = (From users In assistantContext.DAAUserMC
                                Where users.User_ID = companyId
                                Select New With {.Company_ID = users.Company_ID, .DivName = users.DivName}).Distinct
