@@ -65,15 +65,16 @@ Partial Public Class AccountController
     End Function
 
     Public Shared Function ExportTransactions() As List(Of Transactions)
-        Dim conEntities As AccountDBEntities = New AccountDBEntities
-        Dim nullTrxs = From trx In conEntities.Transactions Where String.IsNullOrEmpty(trx.QBInvoiceNumber)
-        Dim nullTrxsCount As Integer = nullTrxs.Count
+        Using conEntities As AccountDBEntities = New AccountDBEntities
+            Dim nullTrxs = From trx In conEntities.Transactions Where String.IsNullOrEmpty(trx.QBInvoiceNumber)
+            Dim nullTrxsCount As Integer = nullTrxs.Count
 
-        If nullTrxsCount > 0 Then
-            Return nullTrxs.ToList
-        Else
-            Return New List(Of Transactions)
-        End If
+            If nullTrxsCount > 0 Then
+                Return nullTrxs.ToList
+            Else
+                Return New List(Of Transactions)
+            End If
+        End Using
 
     End Function
 
@@ -118,7 +119,7 @@ Partial Public Class AccountController
             Dim objectSet As IQueryable(Of Invoices) = Con.Invoices
             ' An invoice is pending when it was created or updated after the last sync, or has no
             ' QuickBooks invoice number.
-            Dim invoiceIds = (From invoice In objectSet Where (invoice.CreatedDate > lastSyncDate) OrElse (invoice.UpdatedDate.HasValue AndAlso invoice.UpdatedDate > lastSyncDate) OrElse invoice.QBInvoiceNumber = "" Select invoice.InvoiceId)
+            Dim invoiceIds = (From invoice In objectSet Where (invoice.CreatedDate > lastSyncDate) OrElse (invoice.UpdatedDate.HasValue AndAlso invoice.UpdatedDate > lastSyncDate) OrElse String.IsNullOrEmpty(invoice.QBInvoiceNumber) Select invoice.InvoiceId)
 
             If invoiceIds.Count > 0 Then
                 Return True

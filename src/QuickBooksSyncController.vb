@@ -158,7 +158,7 @@ Public Class QuickBooksSyncController
             'get invoices
             Dim qInvoices = From invoice In ctx.Invoices
                             Where ((invoice.InvoiceDate > lastSync Or (invoice.UpdatedDate.HasValue AndAlso invoice.UpdatedDate.Value > lastSync)) Or
-                                   invoice.QBInvoiceNumber = "" Or
+                                   String.IsNullOrEmpty(invoice.QBInvoiceNumber) Or
                                    (invoice.QBPaymentRecord.HasValue AndAlso invoice.QBPaymentRecord.Value = False AndAlso invoice.InvoiceStatus = CInt(InvoiceStatus.Paid))) And
                                   invoice.InvoiceStatus <> CInt(InvoiceStatus.Void)
                             Select invoice.InvoiceId
