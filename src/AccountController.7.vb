@@ -360,17 +360,18 @@ Partial Public Class AccountController
     End Sub
 
     Public Shared Function IsPaymentMethodInUse(ByVal paymentMethodId As Integer) As Boolean
-        Dim context As New DataEntities.AccountDBEntities
-        Dim _ids As IQueryable(Of Integer) = _
-            From accountServices In context.AccountServices _
-            Where accountServices.AccountPaymentMethods.AccountPaymentMethodId = paymentMethodId _
-                AndAlso accountServices.AccountServiceStatus.AccountStatusId <> 2 _
-            Select accountServices.AccountServiceId
-        ' True when at least one service whose status id is not 2 uses this payment method.
-        If _ids.Count > 0 Then
-            Return True
-        End If
-        Return False
+        Using context As New DataEntities.AccountDBEntities
+            Dim _ids As IQueryable(Of Integer) = _
+                From accountServices In context.AccountServices _
+                Where accountServices.AccountPaymentMethods.AccountPaymentMethodId = paymentMethodId _
+                    AndAlso accountServices.AccountServiceStatus.AccountStatusId <> 2 _
+                Select accountServices.AccountServiceId
+            ' True when at least one service whose status id is not 2 uses this payment method.
+            If _ids.Count > 0 Then
+                Return True
+            End If
+            Return False
+        End Using
     End Function
 
     Public Shared Sub UpdatePaymentMethod(ByRef accountId As Integer, ByRef paymentMethod As PaymentMethod)

@@ -79,18 +79,19 @@ Partial Public Class AccountController
 
     Public Shared Function GetAdminUserContact(UserId As Guid) As Contact
 
-        Dim dbEntity As New AccountDBEntities()
+        Using dbEntity As New AccountDBEntities()
 
-        Dim adminId = (From admins In dbEntity.AdminUsers
-                       Where admins.UserId = UserId
-                       Select admins.Contacts.ContactId).ToList()
+            Dim adminId = (From admins In dbEntity.AdminUsers
+                           Where admins.UserId = UserId
+                           Select admins.Contacts.ContactId).ToList()
 
-        ' Returns Nothing when no administrator has this UserId.
-        If adminId.Count > 0 Then
-            Return GetContactById(adminId.First())
-        End If
+            ' Returns Nothing when no administrator has this UserId.
+            If adminId.Count > 0 Then
+                Return GetContactById(adminId.First())
+            End If
 
-        Return Nothing
+            Return Nothing
+        End Using
 
     End Function
 
@@ -114,21 +115,22 @@ Partial Public Class AccountController
 
     Public Shared Function IsAdminAccountManager(UserId As Guid) As Boolean
 
-        Dim dbEntities = New AccountDBEntities()
+        Using dbEntities = New AccountDBEntities()
 
-        Dim adminUser = (From admins In dbEntities.AdminUsers
-                         Where admins.UserId = UserId
-                         Select admins.IsAccountManager).ToList()
+            Dim adminUser = (From admins In dbEntities.AdminUsers
+                             Where admins.UserId = UserId
+                             Select admins.IsAccountManager).ToList()
 
-        If adminUser.Count > 0 Then
-            Dim isAccountManager = adminUser.First()
-            ' A null IsAccountManager is reported as false, the same as an unknown user.
-            If isAccountManager.HasValue Then
-                Return CBool(adminUser.First())
+            If adminUser.Count > 0 Then
+                Dim isAccountManager = adminUser.First()
+                ' A null IsAccountManager is reported as false, the same as an unknown user.
+                If isAccountManager.HasValue Then
+                    Return CBool(adminUser.First())
+                End If
             End If
-        End If
 
-        Return False
+            Return False
+        End Using
     End Function
 
     Public Shared Function CheckAdminLoginName(username As String) As Boolean
@@ -138,17 +140,18 @@ Partial Public Class AccountController
             Return False
         End If
 
-        Dim dbEntities = New AccountDBEntities()
-        Dim loginName = (From admins In dbEntities.AdminUsers
-                         Where admins.Login = username
-                         Select admins.UserId).ToList()
+        Using dbEntities = New AccountDBEntities()
+            Dim loginName = (From admins In dbEntities.AdminUsers
+                             Where admins.Login = username
+                             Select admins.UserId).ToList()
 
-        ' The name is free only when no administrator already has this exact login.
-        If loginName.Count > 0 Then
-            Return False
-        End If
+            ' The name is free only when no administrator already has this exact login.
+            If loginName.Count > 0 Then
+                Return False
+            End If
 
-        Return True
+            Return True
+        End Using
 
     End Function
 
@@ -186,19 +189,20 @@ Partial Public Class AccountController
     ''' <returns>Admin User If found, other wise Nothing</returns>
     Public Shared Function GetUserById(userId As Guid) As AdminUsers
 
-        Dim dbEntities = New AccountDBEntities()
+        Using dbEntities = New AccountDBEntities()
 
-        ' Contacts is loaded with the user because GetUserNameById reads the first and last
-        ' name from it.
-        Dim admin = (From users In dbEntities.AdminUsers.Include("Contacts")
-                     Where users.UserId = userId
-                     Select users).ToList()
+            ' Contacts is loaded with the user because GetUserNameById reads the first and last
+            ' name from it.
+            Dim admin = (From users In dbEntities.AdminUsers.Include("Contacts")
+                         Where users.UserId = userId
+                         Select users).ToList()
 
-        If admin.Count > 0 Then
-            Return admin.First()
-        End If
+            If admin.Count > 0 Then
+                Return admin.First()
+            End If
 
-        Return Nothing
+            Return Nothing
+        End Using
     End Function
 
     Public Shared Function GetUserNameById(userId As Guid) As String
