@@ -26,9 +26,9 @@ Partial Public Class AccountController
                 Dim canceledStatus As AccountServiceStatus = _
                     (From ss As AccountServiceStatus In _
                          accountDB.AccountServiceStatus _
-                     Where ss.AccountStatusId = 2) _
+                     Where ss.AccountStatusId = ServiceStatus.Cancelled) _
                     .FirstOrDefault
-                ' With no status row whose AccountStatusId is 2, the services are left unchanged
+                ' With no Cancelled status row, the services are left unchanged
                 ' and nothing is saved.
                 If canceledStatus IsNot Nothing Then
 

@@ -32,10 +32,10 @@ Partial Public Class AccountController
             If result.Count = 1 Then
                 Dim invoiceStatus As Integer = result.First()
 
-                ' Only status 2 reads as success. Every other status, including unknown ones,
+                ' Only Paid reads as success. Every other status, including unknown ones,
                 ' counts as failed.
                 Select Case invoiceStatus
-                    Case 2
+                    Case Objects.InvoiceStatus.Paid
                         Return False
                     Case Else
                         Return True

@@ -157,14 +157,14 @@ Partial Public Class AccountController
             Dim _ids As IQueryable(Of Integer)
             Using context As New DataEntities.AccountDBEntities
                 ' The query is deferred, so Count and ToList must run inside the Using block,
-                ' before the context is disposed. Services whose status id is 2 are left out.
+                ' before the context is disposed. Cancelled services are left out.
                 _ids = _
                     From accSvc In context.AccountServices _
                     Where accSvc.DiscountExpireDate.HasValue _
                         AndAlso accSvc.DiscountExpireDate.Value.Year = DateTime.Now.Year _
                         AndAlso accSvc.DiscountExpireDate.Value.Month = DateTime.Now.Month _
                         AndAlso accSvc.DiscountExpireDate.Value.Day = DateTime.Now.Day _
-                        AndAlso accSvc.AccountServiceStatus.AccountStatusId <> 2 _
+                        AndAlso accSvc.AccountServiceStatus.AccountStatusId <> ServiceStatus.Cancelled _
                     Select accSvc.AccountServiceId
                 If _ids.Count > 0 Then
                     Dim accountServices As List(Of AccountService) = accountsDataManager.GetAccountServices(_ids.ToList)
@@ -364,9 +364,9 @@ Partial Public Class AccountController
             Dim _ids As IQueryable(Of Integer) = _
                 From accountServices In context.AccountServices _
                 Where accountServices.AccountPaymentMethods.AccountPaymentMethodId = paymentMethodId _
-                    AndAlso accountServices.AccountServiceStatus.AccountStatusId <> 2 _
+                    AndAlso accountServices.AccountServiceStatus.AccountStatusId <> ServiceStatus.Cancelled _
                 Select accountServices.AccountServiceId
-            ' True when at least one service whose status id is not 2 uses this payment method.
+            ' True when at least one service that is not cancelled uses this payment method.
             If _ids.Count > 0 Then
                 Return True
             End If

@@ -116,11 +116,11 @@ Partial Public Class AccountController
     Dim dtm As New AccountDataManager
     Dim accIds = New List(Of Integer)
     ' Rows with this status id are left out, so every other status of the service is returned.
-    Dim activeStatus As Integer = 2
+    Dim cancelledStatus As Integer = ServiceStatus.Cancelled
 
     Using entities As New AccountDBEntities
       accIds = (From accSrvs In entities.AccountServices
-               Where (accSrvs.Service.ServiceId = serviceId AndAlso (accSrvs.AccountServiceStatus.AccountStatusId <> activeStatus))
+               Where (accSrvs.Service.ServiceId = serviceId AndAlso (accSrvs.AccountServiceStatus.AccountStatusId <> cancelledStatus))
                Select accSrvs.AccountServiceId).ToList
     End Using
 

@@ -102,8 +102,8 @@ Partial Public Class AccountController
         ' saved.
         If enableBilling Then
             Using accountEntity As New AccountDBEntities()
-                Dim activeStatus As AccountServiceStatus = (From ss In accountEntity.AccountServiceStatus Where ss.AccountStatusId = 1).FirstOrDefault()
-                ' Without a status row of id 1, services are left unchanged.
+                Dim activeStatus As AccountServiceStatus = (From ss In accountEntity.AccountServiceStatus Where ss.AccountStatusId = ServiceStatus.Active).FirstOrDefault()
+                ' Without an Active status row, services are left unchanged.
                 If activeStatus IsNot Nothing Then
                     For Each accountService In (From a In accountEntity.AccountServices Where a.BSCId = userId AndAlso a.Service.Name.Contains("TowMagic")).ToList()
                         accountService.AccountServiceStatus = activeStatus

@@ -49,7 +49,7 @@ Public Class QuickBooksSyncController
         objS.Config(_qbConfig)
 
         objS.QBConnectionString = _qbConnection
-        objS.QueryType = CType(4, nsoftware.IBizQB.ObjsearchQueryTypes)
+        objS.QueryType = nsoftware.IBizQB.ObjsearchQueryTypes.InvoiceSearch
         objS.RefNumber = invoice.QuickBooksInvoiceNumber
         objS.Search()
 
@@ -84,7 +84,7 @@ Public Class QuickBooksSyncController
             ' IBiz QB takes amounts as whole cents, e.g. 125.50 is sent as 12550.
             recievePayment.Amount = Convert.ToInt32(invoice.InvoiceTotal * 100)
             recievePayment.Memo = "This recieve payment was created through the billing system."
-            recievePayment.ApplyTo = CType(0, nsoftware.IBizQB.ReceivepaymentApplyTos)
+            recievePayment.ApplyTo = nsoftware.IBizQB.ReceivepaymentApplyTos.ApplyToRefNumber
             recievePayment.RefNumber = invoice.QuickBooksInvoiceNumber
             recievePayment.PaymentMethodName = getPaymentMethodName(invoice.PaymentMethod.PaymentMethodType)
             recievePayment.Add()
