@@ -96,9 +96,7 @@ Partial Public Class AccountController
                     transId = "0"
                 Else
                     Try
-                        Dim transactionsRes As String = String.Empty
-                        transactionsRes = ProcessPayment(invoice.Account, invoice.PaymentMethod, invoice.InvoiceTotal, transId)
-                        tran.Description = transactionsRes
+                        tran.Description = ProcessPayment(invoice.Account, invoice.PaymentMethod, invoice.InvoiceTotal, transId)
                         tran.IsSuccessful = True
                         invoice.InvoiceStatus = InvoiceStatus.PaymentReceived
                     Catch ex As SagePaymentsException

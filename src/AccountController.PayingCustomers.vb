@@ -21,8 +21,6 @@ Partial Public Class AccountController
         Dim accountList As New List(Of RenbeVio.Accounting.Objects.Account)
         Dim accountIds As IQueryable(Of Integer)
 
-        Dim dm As New Data.AccountDataManager
-
         Using dbContext As New AccountDBEntities
 
             ' The Dispatch Anywhere and TowMagic cases match service text by substring, so any

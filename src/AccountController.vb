@@ -32,7 +32,6 @@ Partial Public Class AccountController
 
         Dim contactList As New List(Of Contacts)
         Dim unassignedNames As New List(Of String)
-        Dim accountManagerExists = False
 
         Dim dbAccount As New AccountDBEntities()
 
@@ -125,7 +124,7 @@ Partial Public Class AccountController
                 Dim isAccountManager = adminUser.First()
                 ' A null IsAccountManager is reported as false, the same as an unknown user.
                 If isAccountManager.HasValue Then
-                    Return CBool(adminUser.First())
+                    Return isAccountManager.Value
                 End If
             End If
 

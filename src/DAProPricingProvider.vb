@@ -106,7 +106,7 @@ Public Partial Class DAProPricingProvider
                         ' The window is half-open (previous inclusive, current exclusive), so
                         ' a record exactly on a bill date is counted in one period only.
                         Dim calls = From workOrd In deskTopEntity.WorkOrd
-                                    Where CType(workOrd.WRecTime, Date?).HasValue AndAlso workOrd.WRecTime >= CType(PreviousBillDate, Date?) AndAlso workOrd.WRecTime < CType(CurrentBillDate, Date?)
+                                    Where workOrd.WRecTime >= PreviousBillDate AndAlso workOrd.WRecTime < CurrentBillDate
                         _callCount = calls.Count()
                     End Using
                 End If

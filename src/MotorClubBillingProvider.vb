@@ -38,7 +38,7 @@ Public Class MotorClubBillingProvider
             If adminCount.Count > 0 Then
                 Dim ADMINTotal As Short? = adminCount.First
                 If ADMINTotal.HasValue Then
-                    Dim pricing = (From sp In accountService.Service.ServicePricing Where sp.Count = adminCount.First AndAlso sp.PricingOperator = "=" Select sp.Price)
+                    Dim pricing = (From sp In accountService.Service.ServicePricing Where sp.Count = ADMINTotal AndAlso sp.PricingOperator = "=" Select sp.Price)
                     If pricing.Count() = 0 Then
                         Dim greaterPricing = (From sp In accountService.Service.ServicePricing Where sp.PricingOperator = ">" Select sp)
                         ' Used only when exactly one ">" tier exists; none or several fall through to

@@ -165,8 +165,6 @@ Public Class QuickBooksSyncController
                             Distinct
             'create invoice to quick books
             If qInvoices.Count > 0 Then
-                Dim invoice As New nsoftware.IBizQB.Invoice
-
                 For Each id As Integer In qInvoices
                     Try
                         Dim bInvoice As Invoice = AccountController.GetInvoiceById(id)

@@ -99,9 +99,6 @@ Public Class SagePaymentsController
     ''' without calling the gateway, so changes to name or address alone are not sent.
     ''' </summary>
     Public Sub UpdateGatewayPayer(ByRef paymentMethod As Objects.PaymentMethod)
-        Dim status As Integer = 0
-        Dim vsisa As Integer = 1
-
         Dim contact As Objects.Contact = paymentMethod.BillingContact
         Dim address As Objects.Address = paymentMethod.BillingAddress
 
@@ -150,9 +147,6 @@ Public Class SagePaymentsController
     ''' Only the failure message differs.
     ''' </summary>
     Public Sub UpdateGatewayPayer(ByRef accountService As Objects.AccountService)
-        Dim status As Integer = 0
-        Dim vsisa As Integer = 1
-
         Dim contact As Objects.Contact = accountService.PaymentMethod.BillingContact
         Dim address As Objects.Address = accountService.PaymentMethod.BillingAddress
 

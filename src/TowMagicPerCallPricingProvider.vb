@@ -69,7 +69,6 @@ Partial Public Class TowMagicPerCallPricingProvider
                                   ByVal sendEmail As Boolean) As Object
         ' This must run first because the query filters on PreviousBillDate.
         setPreviousBillDate(accountService)
-        Dim faxCount As Integer = 0
         Dim domEntities As New DAAssistantEntities
 
         ' The date range includes the start and excludes the end, so a call exactly at a bill date

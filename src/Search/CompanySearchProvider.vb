@@ -42,7 +42,6 @@ Namespace Search
                                 oSearchResult.ProductId = CType(User.User_id, String)
                                 results.Add(oSearchResult)
                             Next
-                        Else
                         End If
                     End If
                 Case SearchType.CompanySearchType.TowMagicSubSearch
@@ -94,7 +93,6 @@ Namespace Search
                                 result.ProductId = CType(userCompany.BSCompany_ID, String)
                                 results.Add(result)
                             Next
-                        Else
                         End If
                     End If
                 Case SearchType.CompanySearchType.DispatchAnywhereStarterSearch
@@ -122,7 +120,6 @@ Namespace Search
                                 result.ProductId = CType(userCompany.Company_ID, String)
                                 results.Add(result)
                             Next
-                        Else
                         End If
                     End If
                 Case SearchType.CompanySearchType.MotorclubBillingSearch

@@ -10,8 +10,6 @@ Class InvoiceSearchProvider
 
             Dim invoices As Generic.List(Of DataEntities.Invoices)
 
-            Dim dateRangeSpecified As Boolean = searchCriteria.StartDate.HasValue And searchCriteria.EndDate.HasValue
-
             Dim startDate As DateTime
             Dim endDate As DateTime
 
@@ -174,7 +172,7 @@ Class InvoiceSearchProvider
                     searchResult.InvoiceStatus = [Enum].GetName(GetType(Objects.InvoiceStatus), invoice.InvoiceStatus)
                 End If
 
-                searchResults.Add(CType(searchResult, SearchResult))
+                searchResults.Add(searchResult)
             Next
 
             ' A ResultCount of zero applies no cap at this step.

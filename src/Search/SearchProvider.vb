@@ -16,16 +16,12 @@ Namespace Search
             Select Case searchCriteria.SearchProviderType
                 Case SearchProviderType.Account
                     provider = New AccountSearchProvider
-                    Exit Select
                 Case SearchProviderType.Company
                     provider = New CompanySearchProvider
-                    Exit Select
                 Case SearchProviderType.Invoice
                     provider = New InvoiceSearchProvider
-                    Exit Select
                 Case SearchProviderType.PaymentMethod
                     provider = New PaymentMethodSearchProvider
-                    Exit Select
                 Case Else
                     Throw New NotSupportedException("Invalid Search Type")
             End Select
