@@ -53,7 +53,7 @@ Partial Public Class AccountController
     ''' <summary>
     ''' Orders account services by company name, then by service.
     ''' </summary>
-    Private Shared Function CompareAccounts1(ByVal x As AccountService, ByVal y As AccountService) As Integer
+    Private Shared Function CompareAccountsThenServices(ByVal x As AccountService, ByVal y As AccountService) As Integer
         Dim result As Integer = CompareAccounts(x, y)
         If result = 0 Then result = String.Compare(x.DisplayText, y.DisplayText, StringComparison.CurrentCultureIgnoreCase)
         Return result

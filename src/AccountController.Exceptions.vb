@@ -103,10 +103,10 @@ Public Class SagePaymentsException
         _sageErrorMessage = message
         ' Must run after both fields are set, because the text is built from
         ' _sageErrorMessage.
-        getMessage(code)
+        setMessage(code)
     End Sub
 
-    Private Sub getMessage(ByVal errorCode As String)
+    Private Sub setMessage(ByVal errorCode As String)
         Select Case errorCode
             ' -1 shows the service message as is. 000000 and 999999 hide it behind generic
             ' text. Other codes are prefixed as a rejection.

@@ -12,7 +12,7 @@ Imports BeaconException
 Partial Public Class AccountController
 
     Public Shared Function GetGatewayGroupIds() As Dictionary(Of String, String)
-        Dim gatewayGroupAccountDictionary As List(Of AccountDictionary) = getDictionaryItems("GatewayGroupId")
+        Dim gatewayGroupAccountDictionary As List(Of AccountDictionary) = GetDictionaryItems("GatewayGroupId")
         Dim gatewayGroupDictionary As Dictionary(Of String, String) = New Dictionary(Of String, String)
 
         Dim shortDescription As String
@@ -42,7 +42,7 @@ Partial Public Class AccountController
     End Sub
 
     Public Shared Function GetMerchantKey() As String
-        Dim MerchantKeyAccountDictionary As List(Of AccountDictionary) = getDictionaryItems("MerchantKey")
+        Dim MerchantKeyAccountDictionary As List(Of AccountDictionary) = GetDictionaryItems("MerchantKey")
 
         If MerchantKeyAccountDictionary IsNot Nothing Then
             Return MerchantKeyAccountDictionary.First.Value
@@ -54,7 +54,7 @@ Partial Public Class AccountController
 
     Public Shared Function GetMerchantId() As String
 
-        Dim MerchantIdAccountDictionary As List(Of AccountDictionary) = getDictionaryItems("MerchantId")
+        Dim MerchantIdAccountDictionary As List(Of AccountDictionary) = GetDictionaryItems("MerchantId")
 
         If MerchantIdAccountDictionary IsNot Nothing Then
             Return MerchantIdAccountDictionary.First.Value
@@ -82,11 +82,11 @@ Partial Public Class AccountController
     Public Shared Sub UpdateTransaction(ByVal trxId As Integer, ByVal quickBooksInvoiceId As String)
         Using Con As New AccountDBEntities()
             Dim objectSet As IQueryable(Of Transactions) = Con.Transactions
-            Dim nullTrxs = From trx In objectSet Where trx.TransactionId = trxId
-            Dim nullTrxsCount As Integer = nullTrxs.Count
+            Dim matchingTrxs = From trx In objectSet Where trx.TransactionId = trxId
+            Dim matchingTrxsCount As Integer = matchingTrxs.Count
 
-            If nullTrxsCount > 0 Then
-                nullTrxs.First.QBInvoiceNumber = quickBooksInvoiceId
+            If matchingTrxsCount > 0 Then
+                matchingTrxs.First.QBInvoiceNumber = quickBooksInvoiceId
                 Con.SaveChanges()
             End If
         End Using
@@ -104,7 +104,7 @@ Partial Public Class AccountController
         ' With no stored sync date, every invoice created after 1980 counts as unsynced.
         Dim syncDate As Date = New Date(1980, 1, 1)
 
-        Dim syncDateList As List(Of AccountDictionary) = getDictionaryItems("SyncDate")
+        Dim syncDateList As List(Of AccountDictionary) = GetDictionaryItems("SyncDate")
         If syncDateList IsNot Nothing Then
             If syncDateList.Count > 0 Then syncDate = Date.Parse(syncDateList.First.Value, Globalization.CultureInfo.InvariantCulture)
         End If
@@ -136,7 +136,7 @@ Partial Public Class AccountController
     End Sub
 
     Public Shared Function GetQuickBooksIp() As String
-        Dim qbIpList As List(Of AccountDictionary) = getDictionaryItems("QBIpAddress")
+        Dim qbIpList As List(Of AccountDictionary) = GetDictionaryItems("QBIpAddress")
         If qbIpList Is Nothing Then
             ' With no stored address, QuickBooks is expected on the local machine.
             Return "localhost"
@@ -203,8 +203,8 @@ Partial Public Class AccountController
 
     Public Shared Function CalculateRecurringCharge(ByRef accountService As AccountService) As Decimal
         ' The pricing provider is chosen by the service's name.
-        Dim rpp As IPricingProvider = PricingConfigurationManager.GetPricingProvider(accountService.Service.ServiceName)
-        Return rpp.CalculateCharge(accountService)
+        Dim pricingProvider As IPricingProvider = PricingConfigurationManager.GetPricingProvider(accountService.Service.ServiceName)
+        Return pricingProvider.CalculateCharge(accountService)
     End Function
 
 #End Region

@@ -142,8 +142,8 @@ Partial Public Class AccountController
                Select accSrvs.AccountServiceId).ToList
     End Using
     Dim accountServices = dtm.GetAccountServices(accIds)
-    ' This list is sorted with CompareAccounts1, not the comparer used in the by-service list.
-    accountServices.Sort(AddressOf CompareAccounts1)
+    ' This list is sorted with CompareAccountsThenServices, not the comparer used in the by-service list.
+    accountServices.Sort(AddressOf CompareAccountsThenServices)
     Return accountServices
   End Function
 

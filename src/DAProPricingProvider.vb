@@ -153,11 +153,11 @@ Public Partial Class DAProPricingProvider
                         Select company.CoMainSQL, company.CoDatabase
 
             If query.Count > 0 Then
-                Dim mySQLname As String = query.First().CoMainSQL
+                Dim serverName As String = query.First().CoMainSQL
                 Dim database As String = query.First().CoDatabase
 
                 ' Connection string need to create an instance of DAEntities.
-                connectionString = String.Format(System.Configuration.ConfigurationManager.ConnectionStrings("DADBEntities").ConnectionString, mySQLname, database)
+                connectionString = String.Format(System.Configuration.ConfigurationManager.ConnectionStrings("DADBEntities").ConnectionString, serverName, database)
 
                 deskTopEntity = New DACompanyEntities(connectionString)
             Else

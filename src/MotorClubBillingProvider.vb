@@ -34,11 +34,11 @@ Public Class MotorClubBillingProvider
     ''' </summary>
     Public Function CalculateCharge(ByVal accountService As AccountService) As Decimal Implements IPricingProvider.CalculateCharge
         Using entity As New DAAdminEntities
-            Dim adminCount = From admin In entity.DACompany Where admin.BSCompany_ID = accountService.BSCId Select admin.CoDAUserCount
-            If adminCount.Count > 0 Then
-                Dim ADMINTotal As Short? = adminCount.First
-                If ADMINTotal.HasValue Then
-                    Dim pricing = (From sp In accountService.Service.ServicePricing Where sp.Count = ADMINTotal AndAlso sp.PricingOperator = "=" Select sp.Price)
+            Dim userCounts = From company In entity.DACompany Where company.BSCompany_ID = accountService.BSCId Select company.CoDAUserCount
+            If userCounts.Count > 0 Then
+                Dim userCount As Short? = userCounts.First
+                If userCount.HasValue Then
+                    Dim pricing = (From sp In accountService.Service.ServicePricing Where sp.Count = userCount AndAlso sp.PricingOperator = "=" Select sp.Price)
                     If pricing.Count() = 0 Then
                         Dim greaterPricing = (From sp In accountService.Service.ServicePricing Where sp.PricingOperator = ">" Select sp)
                         ' Used only when exactly one ">" tier exists; none or several fall through to

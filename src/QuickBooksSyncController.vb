@@ -10,8 +10,8 @@ Public Class QuickBooksSyncController
     Private _qbConnection As String
     Private _lastSync As DateTime
 
-    Public Sub New(qbCongif As String, qbConnection As String)
-        _qbConfig = qbCongif
+    Public Sub New(qbConfig As String, qbConnection As String)
+        _qbConfig = qbConfig
         _qbConnection = qbConnection
         ' The last sync date is read once, here, so this instance only looks for changes made
         ' after that moment.
@@ -44,16 +44,16 @@ Public Class QuickBooksSyncController
     ''' </summary>
     Private Function isInvoicePaid(ByVal invoice As Invoice) As Boolean
         Dim inv As New nsoftware.IBizQB.Invoice
-        Dim objS As New nsoftware.IBizQB.Objsearch
-        objS.Reset()
-        objS.Config(_qbConfig)
+        Dim invoiceSearch As New nsoftware.IBizQB.Objsearch
+        invoiceSearch.Reset()
+        invoiceSearch.Config(_qbConfig)
 
-        objS.QBConnectionString = _qbConnection
-        objS.QueryType = nsoftware.IBizQB.ObjsearchQueryTypes.InvoiceSearch
-        objS.RefNumber = invoice.QuickBooksInvoiceNumber
-        objS.Search()
+        invoiceSearch.QBConnectionString = _qbConnection
+        invoiceSearch.QueryType = nsoftware.IBizQB.ObjsearchQueryTypes.InvoiceSearch
+        invoiceSearch.RefNumber = invoice.QuickBooksInvoiceNumber
+        invoiceSearch.Search()
 
-        inv.QBResponseAggregate = objS.ResultAggregate(0)
+        inv.QBResponseAggregate = invoiceSearch.ResultAggregate(0)
 
         Return inv.IsPaid
     End Function
@@ -65,14 +65,14 @@ Public Class QuickBooksSyncController
         If Not isInvoicePaid(invoice) Then
 
             Dim recievePayment As New nsoftware.IBizQB.Receivepayment
-            Dim date1 As String = String.Empty
+            Dim paymentDate As String = String.Empty
             ' Uses the date of the first successful transaction, or today's date when there is
             ' none.
-            Dim pTran = invoice.Transactions.Find(Function(t) t.IsSuccessful)
-            If Not pTran Is Nothing Then
-                date1 = pTran.TransactionDate.ToString("MM/dd/yyyy")
+            Dim paidTransaction = invoice.Transactions.Find(Function(t) t.IsSuccessful)
+            If Not paidTransaction Is Nothing Then
+                paymentDate = paidTransaction.TransactionDate.ToString("MM/dd/yyyy")
             Else
-                date1 = DateTime.Now.ToString("MM/dd/yyyy")
+                paymentDate = DateTime.Now.ToString("MM/dd/yyyy")
             End If
 
             'recievePayment
@@ -80,7 +80,7 @@ Public Class QuickBooksSyncController
             recievePayment.QBConnectionString = _qbConnection
             recievePayment.Config(_qbConfig)
             recievePayment.CustomerId = invoice.Account.QuickBooksAccountId
-            recievePayment.TransactionDate = date1
+            recievePayment.TransactionDate = paymentDate
             ' IBiz QB takes amounts as whole cents, e.g. 125.50 is sent as 12550.
             recievePayment.Amount = Convert.ToInt32(invoice.InvoiceTotal * 100)
             recievePayment.Memo = "This recieve payment was created through the billing system."

@@ -7,9 +7,9 @@ Public Class SagePaymentsController
     Private _merchantId As String
     Private _merchantKey As String
 
-    Public Sub New(mId As String, mKey As String)
-        _merchantId = mId
-        _merchantKey = mKey
+    Public Sub New(merchantId As String, merchantKey As String)
+        _merchantId = merchantId
+        _merchantKey = merchantKey
     End Sub
 
     ''' <summary>

@@ -69,14 +69,14 @@ Partial Public Class TowMagicPerCallPricingProvider
                                   ByVal sendEmail As Boolean) As Object
         ' This must run first because the query filters on PreviousBillDate.
         setPreviousBillDate(accountService)
-        Dim domEntities As New DAAssistantEntities
+        Dim assistantEntities As New DAAssistantEntities
 
         ' The date range includes the start and excludes the end, so a call exactly at a bill date
         ' is counted in only one period.
-        Dim callQuery = From calls In domEntities.DDCallLog _
-                        Join daaMc In domEntities.DAAMC _
+        Dim callQuery = From calls In assistantEntities.DDCallLog _
+                        Join daaMc In assistantEntities.DAAMC _
                         On calls.MCKey Equals daaMc.MCKey _
-                        Join userMc In domEntities.DAAUserMC _
+                        Join userMc In assistantEntities.DAAUserMC _
                         On daaMc.BSMC_ID Equals userMc.BSMC_ID _
                         And calls.Contractor_ID Equals userMc.Contractor_ID _
                         Where calls.DDDSPTime >= PreviousBillDate _
@@ -88,7 +88,7 @@ Partial Public Class TowMagicPerCallPricingProvider
         'the query doesn't occur
         Dim callsList = callQuery.ToList
         ' The calls are in memory now, so the context and its connection are released.
-        domEntities.Dispose()
+        assistantEntities.Dispose()
 
         'Get the call count for TowMagic
         _callCount = callsList.Distinct().Count()

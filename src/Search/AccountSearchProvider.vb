@@ -7,8 +7,8 @@ Friend Class AccountSearchProvider : Implements ISearchProvider
         Dim context As New AccountDBEntities
         Dim results As New List(Of Accounts)
 
-        ' With any search type other than AllFields, an empty or null SearchValue skips the lookup
-        ' and returns an empty list. AllFields ignores the value and returns every account.
+        ' With any search type other than All, an empty or null SearchValue skips the lookup
+        ' and returns an empty list. All ignores the value and returns every account.
         If searchCriteria.SearchType = SearchType.AccountSearchType.All OrElse Not String.IsNullOrEmpty(searchCriteria.SearchValue) Then
             Select Case searchCriteria.SearchType
                 Case SearchType.AccountSearchType.AccountId
@@ -29,25 +29,25 @@ Friend Class AccountSearchProvider : Implements ISearchProvider
                 Case SearchType.AccountSearchType.GatewayPayerId
 
                     If IsNumeric(searchCriteria.SearchValue) Then
-                        Dim gpi As Integer = Convert.ToInt32(searchCriteria.SearchValue)
+                        Dim gatewayPayerId As Integer = Convert.ToInt32(searchCriteria.SearchValue)
                         results = (From paymentMethod In context.AccountPaymentMethods
-                                  Where paymentMethod.GatewayPayerId = gpi Select paymentMethod.Accounts).Distinct.ToList()
+                                  Where paymentMethod.GatewayPayerId = gatewayPayerId Select paymentMethod.Accounts).Distinct.ToList()
                     End If
 
                 Case SearchType.AccountSearchType.DispatchAnywhereId
                     If IsNumeric(searchCriteria.SearchValue) Then
-                        Dim cid As Integer = System.Int32.Parse(searchCriteria.SearchValue)
+                        Dim bscId As Integer = System.Int32.Parse(searchCriteria.SearchValue)
                         ' BSCId holds the id for more than one service. The display-text filter
                         ' keeps this search to Dispatch Anywhere services only, and the TowMagic
                         ' branch does the same for TowMagic.
                         results = (From accsrvs In context.AccountServices
-                                  Where accsrvs.BSCId = cid AndAlso accsrvs.Service.DisplayText.Contains("Dispatch Anywhere") Select accsrvs.Accounts).Distinct.ToList()
+                                  Where accsrvs.BSCId = bscId AndAlso accsrvs.Service.DisplayText.Contains("Dispatch Anywhere") Select accsrvs.Accounts).Distinct.ToList()
                     End If
                 Case SearchType.AccountSearchType.TowmagicId
                     If IsNumeric(searchCriteria.SearchValue) Then
-                        Dim cid As Integer = System.Int32.Parse(searchCriteria.SearchValue)
+                        Dim bscId As Integer = System.Int32.Parse(searchCriteria.SearchValue)
                         results = (From accsrvs In context.AccountServices
-                                  Where accsrvs.BSCId = cid AndAlso accsrvs.Service.DisplayText.Contains("TowMagic") Select accsrvs.Accounts).Distinct.ToList()
+                                  Where accsrvs.BSCId = bscId AndAlso accsrvs.Service.DisplayText.Contains("TowMagic") Select accsrvs.Accounts).Distinct.ToList()
                     End If
                 Case SearchType.AccountSearchType.AccountManager
                     results = (From managers In context.AccountManagers
@@ -55,18 +55,18 @@ Friend Class AccountSearchProvider : Implements ISearchProvider
 
                 Case SearchType.AccountSearchType.EmailAddress
 
-                    Dim bscacc As New List(Of Accounts)
-                    bscacc.AddRange((From accounts In context.Accounts
+                    Dim matchingAccounts As New List(Of Accounts)
+                    matchingAccounts.AddRange((From accounts In context.Accounts
                                   Where accounts.Contacts.EmailAddress = searchCriteria.SearchValue Select accounts).ToList)
 
-                    bscacc.AddRange((From pms In context.AccountPaymentMethods
+                    matchingAccounts.AddRange((From pms In context.AccountPaymentMethods
                     Where pms.Contacts.EmailAddress = searchCriteria.SearchValue Select pms.Accounts).ToList)
 
 
                     ' An account can match both through its own contact and through a
                     ' payment-method contact. Distinct collapses these because one context returns
                     ' one instance per account key.
-                    results = (bscacc).Distinct.ToList
+                    results = matchingAccounts.Distinct.ToList
 
                 Case SearchType.AccountSearchType.All
                     results = (From accounts In context.Accounts.Include("Addresses")

@@ -13,14 +13,14 @@ Namespace Search
             Select Case searchCriteria.SearchType
                 Case SearchType.CompanySearchType.TowMagicSearch
                     Dim assistantContext As New DataEntities.DAAssistantEntities
-                    Dim results1 = (From users In assistantContext.DAAUser _
-                                   Where users.Company.Contains(searchCriteria.SearchValue) _
-                                   Order By users.User_id Descending _
-                                   Select New With {.Company = users.Company, .User_id = users.User_id})
+                    Dim matchingUsers = (From users In assistantContext.DAAUser _
+                                          Where users.Company.Contains(searchCriteria.SearchValue) _
+                                          Order By users.User_id Descending _
+                                          Select New With {.Company = users.Company, .User_id = users.User_id})
                     ' Count sends its own query to the database, and the loop then runs the query
                     ' again. So the count and the rows come from two separate reads.
-                    If results1.Count > 0 Then
-                        For Each User In results1
+                    If matchingUsers.Count > 0 Then
+                        For Each User In matchingUsers
                             Dim oSearchResult As New CompanySearchResult
                             oSearchResult.CompanyName = User.Company
                             ' The numeric id is turned into a string because ProductId holds text
@@ -33,10 +33,10 @@ Namespace Search
                         ' search value and returns the newest ResultCount users by User_id. With
                         ' any other option, an empty search stays empty.
                         If searchCriteria.SearchOptions = SearchOptions.CompanySearchOptions.IncludeDefualtResults Then
-                            Dim results2 = (From users In assistantContext.DAAUser _
-                                               Order By users.User_id Descending _
-                                               Select New With {.Company = users.Company, .User_id = users.User_id}).Take(searchCriteria.ResultCount)
-                            For Each User In results2
+                            Dim newestUsers = (From users In assistantContext.DAAUser _
+                                                Order By users.User_id Descending _
+                                                Select New With {.Company = users.Company, .User_id = users.User_id}).Take(searchCriteria.ResultCount)
+                            For Each User In newestUsers
                                 Dim oSearchResult As New CompanySearchResult
                                 oSearchResult.CompanyName = User.Company
                                 oSearchResult.ProductId = CType(User.User_id, String)
@@ -50,11 +50,11 @@ Namespace Search
                     ' are listed. Text such as "abc", or a number past Int32 range, lists none.
                     Dim companyId As Integer
                     If Not Integer.TryParse(searchCriteria.SearchValue, companyId) Then Exit Select
-                    Dim results1 = (From users In assistantContext.DAAUserMC
-                               Where users.User_ID = companyId
-                               Select New With {.Company_ID = users.Company_ID, .DivName = users.DivName}).Distinct
-                    If results1.Count > 0 Then
-                        For Each User In results1
+                    Dim divisions = (From users In assistantContext.DAAUserMC
+                                      Where users.User_ID = companyId
+                                      Select New With {.Company_ID = users.Company_ID, .DivName = users.DivName}).Distinct
+                    If divisions.Count > 0 Then
+                        For Each User In divisions
                             ' Division names that parse as numbers are left out of the results.
                             If IsNumeric(User.DivName) Then
                                 Continue For
@@ -65,8 +65,8 @@ Namespace Search
                             results.Add(oSearchResult)
                         Next
                     End If
-                ' This case searches DACompany, while CompanyName below searches CompanyInfo in
-                ' another context. Each case reports its own id column as ProductId.
+                ' This case searches DACompany, while DispatchAnywhereStarterSearch below searches
+                ' CompanyInfo in another context. Each case reports its own id column as ProductId.
                 Case SearchType.CompanySearchType.DispatchAnywhereProSearch
                     Dim oDAdminEntities As New RenbeVio.Accounting.DataEntities.DAAdminEntities
                     Dim companies = (From userCompanies In oDAdminEntities.DACompany _
@@ -81,8 +81,8 @@ Namespace Search
                             results.Add(result)
                         Next
                     Else
-                        ' This follows the same IncludeDefualtResults-only fallback as the Assistant case,
-                        ' ordered by BSCompany_ID.
+                        ' This follows the same IncludeDefualtResults-only fallback as the TowMagicSearch
+                        ' case, ordered by BSCompany_ID.
                         If searchCriteria.SearchOptions = SearchOptions.CompanySearchOptions.IncludeDefualtResults Then
                             companies = (From userCompanies In oDAdminEntities.DACompany _
                                        Order By userCompanies.BSCompany_ID Descending _
@@ -123,12 +123,12 @@ Namespace Search
                         End If
                     End If
                 Case SearchType.CompanySearchType.MotorclubBillingSearch
-                    Dim accountEnitites As New DataEntities.AccountDBEntities
+                    Dim accountEntities As New DataEntities.AccountDBEntities
 
                     ' This case matches on searchCriteria.AccountId, not SearchValue, and keeps
                     ' only services whose name contains "DAPro". It has no fallback, and one
                     ' account with several such services yields one result per service.
-                    Dim accountServices = From accountServices1 In accountEnitites.AccountServices Where accountServices1.Service.Name.Contains("DAPro") AndAlso accountServices1.Accounts.AccountId = searchCriteria.AccountId Select New With {.CompanyName = accountServices1.Accounts.CompanyName, .BSCId = accountServices1.BSCId}
+                    Dim accountServices = From daProService In accountEntities.AccountServices Where daProService.Service.Name.Contains("DAPro") AndAlso daProService.Accounts.AccountId = searchCriteria.AccountId Select New With {.CompanyName = daProService.Accounts.CompanyName, .BSCId = daProService.BSCId}
                     For Each accountService In accountServices
                         Dim oSearchResult As New CompanySearchResult
                         oSearchResult.CompanyName = accountService.CompanyName
