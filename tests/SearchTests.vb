@@ -3,7 +3,7 @@ Imports RenbeVio.Accounting.Search.SearchType
 Imports RenbeVio.Accounting.Search.SearchOptions
 
 ''' <summary>
-''' J26-J29: SearchProvider.Search with Account, Company, Invoice and PaymentMethod criteria, on rows
+''' SearchProvider.Search with Account, Company, Invoice and PaymentMethod criteria, on rows
 ''' made through AccountController (billing database) and by SQL (TowMagic and DA databases).
 ''' </summary>
 Public Class SearchTests
@@ -114,7 +114,7 @@ Public Class SearchTests
 
 #End Region
 
-#Region " J26 accounts "
+#Region " Accounts "
 
     <Fact>
     Public Sub AccountSearchFindsTheAccountByEachSearchType()
@@ -170,7 +170,7 @@ Public Class SearchTests
 
 #End Region
 
-#Region " J27 companies "
+#Region " Companies "
 
     <Fact>
     Public Sub CompanySearchFindsTowMagicUsersDivisionsDACompaniesAndDAProIds()
@@ -218,7 +218,7 @@ Public Class SearchTests
 
 #End Region
 
-#Region " J28 invoices "
+#Region " Invoices "
 
     <Fact>
     Public Sub InvoiceSearchFindsInvoicesByEachSearchType()
@@ -279,7 +279,7 @@ Public Class SearchTests
 
 #End Region
 
-#Region " J29 payment methods "
+#Region " Payment methods "
 
     <Fact>
     Public Sub PaymentMethodSearchFindsCardsByEachSearchType()

@@ -1,5 +1,5 @@
 ''' <summary>
-''' J23 contractor mapping, J24 TowMagic accounts on and off, J25 the TowMagic billing audit.
+''' The TowMagic contractor mapping, TowMagic accounts on and off, and the TowMagic billing audit.
 ''' </summary>
 Public Class TowMagicTests
 
