@@ -1,11 +1,7 @@
-Imports System.Data.EntityClient
 Imports RenbeVio.Accounting.Objects
 Imports RenbeVio.Accounting.DataEntities
 Imports RenbeVio.Accounting.Emails
 Imports RenbeVio.Accounting.Data
-Imports nsoftware.IBiz
-Imports nsoftware.IBizQBWeb
-Imports System.Data.Objects
 
 Partial Public Class AccountController
 

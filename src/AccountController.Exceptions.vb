@@ -2,12 +2,10 @@ Imports RenbeVio.Accounting.Objects
 Imports RenbeVio.Accounting.Data
 Imports RenbeVio.Accounting.DataEntities
 Imports RenbeVio.Accounting.Emails
-Imports CydeTec
 Imports System.Net.Mail
 Imports System.Random
 Imports System.IO.Path
 Imports System.IO.File
-Imports RenbeVio.Accounting.DataEntities.CustomEnums.Account
 
 Partial Public Class AccountController
 

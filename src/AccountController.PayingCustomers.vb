@@ -7,7 +7,6 @@ Imports System.Web.HttpUtility
 Imports RenbeVio.Accounting.DataEntities
 Imports RenbeVio.Accounting.Emails
 
-Imports BeaconException.BeaconException
 
 
 Partial Public Class AccountController

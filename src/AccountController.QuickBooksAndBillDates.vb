@@ -1,4 +1,3 @@
-Imports System.Data.Objects
 Imports System.Web.Security
 Imports System.Web.UI
 Imports System.Linq.Expressions

@@ -1,9 +1,7 @@
-Imports CydeTec
 Imports System.Web
 Imports RenbeVio.Accounting.DataEntities
 Imports RenbeVio.Accounting.Objects
 Imports RenbeVio.Accounting.Emails
-Imports nsoftware.IBizQBWeb
 Imports RenbeVio.Accounting.Data
 
 Partial Public Class AccountController

@@ -8,8 +8,6 @@ Imports RenbeVio.Accounting.Emails
 
 
 Imports Microsoft
-Imports System.Data.Objects
-Imports NsoftwareIbizQ = nsoftware.IBizQBWeb
 Partial Public Class AccountController
 
     Public Shared Sub MapNewContractorToBilling(ByVal contractor As Contractor)

@@ -2,7 +2,6 @@ Imports System.Net.Mail
 Imports RenbeVio.Accounting.DataEntities
 Imports BeaconException
 Imports nsoftware.IBizQB
-Imports System.Data.Entity
 
 Partial Public Class AccountController
 

@@ -1,4 +1,4 @@
-Imports RenbeVio.Accounting.DataEntities, RenbeVio.Accounting.Objects, System.Data.Objects.DataClasses, System.Data.Objects, RenbeVio.Accounting.Data
+Imports RenbeVio.Accounting.DataEntities, RenbeVio.Accounting.Objects, RenbeVio.Accounting.Data
 
 Public Partial Class DAProPricingProvider
     Implements IPricingProvider

@@ -1,4 +1,3 @@
-Imports RenbeVio.Accounting.Components
 Imports RenbeVio.Accounting.DataEntities
 Imports RenbeVio.Accounting.Data
 Imports RenbeVio.Accounting.Objects
