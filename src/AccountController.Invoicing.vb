@@ -152,11 +152,11 @@ Partial Public Class AccountController
         ' Have to query for valid accountservices with discount end date
         Try
             Dim accountsDataManager As New AccountDataManager
-            Dim _ids As IQueryable(Of Integer)
+            Dim ids As IQueryable(Of Integer)
             Using context As New DataEntities.AccountDBEntities
                 ' The query is deferred, so Count and ToList must run inside the Using block,
                 ' before the context is disposed. Cancelled services are left out.
-                _ids = _
+                ids = _
                     From accSvc In context.AccountServices _
                     Where accSvc.DiscountExpireDate.HasValue _
                         AndAlso accSvc.DiscountExpireDate.Value.Year = DateTime.Now.Year _
@@ -164,10 +164,10 @@ Partial Public Class AccountController
                         AndAlso accSvc.DiscountExpireDate.Value.Day = DateTime.Now.Day _
                         AndAlso accSvc.AccountServiceStatus.AccountStatusId <> ServiceStatus.Cancelled _
                     Select accSvc.AccountServiceId
-                If _ids.Count > 0 Then
-                    Dim accountServices As List(Of AccountService) = accountsDataManager.GetAccountServices(_ids.ToList)
-                    Dim _mm As MailMessage = New DiscountExpireNotice(accountServices)
-                    EmailManager.SendEmail(_mm)
+                If ids.Count > 0 Then
+                    Dim accountServices As List(Of AccountService) = accountsDataManager.GetAccountServices(ids.ToList)
+                    Dim mm As MailMessage = New DiscountExpireNotice(accountServices)
+                    EmailManager.SendEmail(mm)
                 End If
             End Using
         Catch ex As Exception
@@ -256,10 +256,10 @@ Partial Public Class AccountController
         ' must match Day.ToString exactly. "1,15" matches day 15, but "01" or " 15" would not.
         Dim billDates As List(Of String) = My.Settings.ScheduledBillDates.Split(","c).ToList
 
-        For Each _accountService As AccountService In accountServices
+        For Each accountService As AccountService In accountServices
             ' The first service with an unlisted day throws, and no later services are checked.
-            If Not billDates.Contains(_accountService.InitialBillDate.Day.ToString) Then
-                Throw New Exception("AccountServiceId# " & _accountService.Id.ToString & " contains an invalid initial billing date. Please correct this before processing due invoices")
+            If Not billDates.Contains(accountService.InitialBillDate.Day.ToString) Then
+                Throw New Exception("AccountServiceId# " & accountService.Id.ToString & " contains an invalid initial billing date. Please correct this before processing due invoices")
             End If
         Next
     End Sub
@@ -359,13 +359,13 @@ Partial Public Class AccountController
 
     Public Shared Function IsPaymentMethodInUse(ByVal paymentMethodId As Integer) As Boolean
         Using context As New DataEntities.AccountDBEntities
-            Dim _ids As IQueryable(Of Integer) = _
+            Dim ids As IQueryable(Of Integer) = _
                 From accountServices In context.AccountServices _
                 Where accountServices.AccountPaymentMethods.AccountPaymentMethodId = paymentMethodId _
                     AndAlso accountServices.AccountServiceStatus.AccountStatusId <> ServiceStatus.Cancelled _
                 Select accountServices.AccountServiceId
             ' True when at least one service that is not cancelled uses this payment method.
-            If _ids.Count > 0 Then
+            If ids.Count > 0 Then
                 Return True
             End If
             Return False

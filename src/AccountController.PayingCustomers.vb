@@ -157,11 +157,11 @@ Partial Public Class AccountController
                         ' A row for the service's BSCId with no AccountServiceId is a user row
                         ' not yet linked to any account service. One such row is enough, so
                         ' the loop stops.
-                        Dim billedAccountServices = (From userMc In dbContext.DAAUserMC
-                                                     Where Not userMc.AccountServiceId.HasValue AndAlso userMc.User_ID = accountService.BSCId
-                                                     Select userMc.User_ID)
+                        Dim unbilledUserIds = (From userMc In dbContext.DAAUserMC
+                                               Where Not userMc.AccountServiceId.HasValue AndAlso userMc.User_ID = accountService.BSCId
+                                               Select userMc.User_ID)
 
-                        If billedAccountServices.Count > 0 Then
+                        If unbilledUserIds.Count > 0 Then
                             updatableTMAccountServices.Add(accountService)
                             isPaidTMAccountService = True
                             Exit For

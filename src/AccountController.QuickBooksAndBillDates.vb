@@ -253,13 +253,13 @@ Partial Public Class AccountController
 
     Public Shared Function GetBillingDays() As List(Of Integer)
         Dim billingDays = My.Settings.ScheduledBillDates.Split(",")
-        Dim temp As List(Of Integer) = New List(Of Integer)
+        Dim dayNumbers As List(Of Integer) = New List(Of Integer)
 
         For Each day As String In billingDays
-            temp.Add(Convert.ToInt32(day))
+            dayNumbers.Add(Convert.ToInt32(day))
         Next
 
-        Return temp
+        Return dayNumbers
     End Function
 
     Public Shared Function GetPreviousBillDate(ByVal scheduledBillDate As Date) As Date
